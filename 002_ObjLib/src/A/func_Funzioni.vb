@@ -19,6 +19,11 @@ Module CadDraw
     Public UnitMode As Double = 1
     Public UnitConversion As Boolean
     Public GridOrigin As CSMath.XYZ
+    ''' <summary>
+    ''' True while cadInsert.drawalt draws a block's entities, which are relative to InsertBase.
+    ''' </summary>
+    Public InInsert As Boolean
+    Public InsertBase As CSMath.XYZ
 
     Public LineEntity As New ObjLib.cadLine 'oggetto entita line
     Public LwPolylineEntity As New ObjLib.cadLwPolyline 'oggetto entita polyline
@@ -65,8 +70,8 @@ Module CadDraw
         Dim segStart As ObjLib.Vector
         Dim segEnd As ObjLib.Vector = Nothing
 
-        ' Dots are short dashes of 2 units on each side, divided by Class1.scaleFactor.
-        Dim dotHalf As Double = 2 / ObjLib.Class1.scaleFactor
+        ' Dots are short dashes of 2 units on each side, divided by ActiveDocHost.scaleFactor.
+        Dim dotHalf As Double = 2 / ObjLib.ActiveDocHost.scaleFactor
         Gl.glBegin(Gl.GL_LINES)
         Dim lastStep As Double = 1 - stepFraction
         For position As Double = 0 To lastStep Step stepFraction
@@ -112,7 +117,7 @@ Module CadDraw
     Public Sub DrawArc3Points(ByVal pt1 As ObjLib.Vector, ByVal pt2 As ObjLib.Vector, ByVal pt3 As ObjLib.Vector)
         Dim circlecenter As New ObjLib.Vector
         Dim circleradius As Double
-        If ObjLib.Class1.FindCircle_3Point(pt1, pt2, pt3, circlecenter, circleradius) Then
+        If ObjLib.ActiveDocHost.FindCircle_3Point(pt1, pt2, pt3, circlecenter, circleradius) Then
             Dim startinganglecircle, endinganglecircle As Double
             Dim middleanglecircle As Double
             Dim xc, yc As Double
@@ -170,7 +175,7 @@ Module CadDraw
             End If
             ' Steps under 0.05 rad are raised to 0.1. A 0.3 rad sweep then emits about three
             ' vertices plus the exact end.
-            angstep = Abs(startinganglecircle - endinganglecircle) / ObjLib.Class1.segmentsayisi
+            angstep = Abs(startinganglecircle - endinganglecircle) / ObjLib.ActiveDocHost.segmentsayisi
             If angstep < 0.05 Then angstep = 0.1
             If Line1 < Line2 Then
                 Dim startingpt As New ObjLib.Vector(0, 0, 0)

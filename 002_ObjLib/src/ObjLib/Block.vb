@@ -97,13 +97,13 @@ Public Class Block
                 Gl.glRotated(image1._Rotation, 0, 0, 1)
                 Gl.glEnable(Gl.GL_ALPHA_TEST)
                 If image1._ImageName Is Nothing = False Then
-                    If Class1.ActiveDoc1.GetInstalledImageIndex(image1._ImageName) Then
-                        result1 = Class1.ActiveDoc1.GetInstalledImage(image1._ImageName)
+                    If ActiveDocHost.ActiveDoc1.GetInstalledImageIndex(image1._ImageName) Then
+                        result1 = ActiveDocHost.ActiveDoc1.GetInstalledImage(image1._ImageName)
 
                         ' Map images are tinted with mapcoloralpha only outside colour-drawing
                         ' mode.
-                        If result1.MapImage And Class1.ColorDrawing = False Then
-                            Gl.glColor4f(1, 1, 1, Class1.mapcoloralpha)
+                        If result1.MapImage And ActiveDocHost.ColorDrawing = False Then
+                            Gl.glColor4f(1, 1, 1, ActiveDocHost.mapcoloralpha)
                         End If
                         Gl.glEnable(Gl.GL_TEXTURE_2D)
                         Gl.glBindTexture(Gl.GL_TEXTURE_2D, result1.ID)
@@ -157,12 +157,12 @@ Public Class Block
             Else
                 ' ColorDrawing is forced on for other entities and then restored so it does not
                 ' carry over.
-                Dim previusdrawing As Boolean = Class1.ColorDrawing
-                Class1.ColorDrawing = True
+                Dim previusdrawing As Boolean = ActiveDocHost.ColorDrawing
+                ActiveDocHost.ColorDrawing = True
                 Gl.glPushMatrix()
                 obj1.drawalt()
                 Gl.glPopMatrix()
-                Class1.ColorDrawing = previusdrawing
+                ActiveDocHost.ColorDrawing = previusdrawing
             End If
 
         Next

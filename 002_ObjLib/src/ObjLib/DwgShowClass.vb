@@ -370,7 +370,7 @@ Public Class DwgShowClass
     Shared Sub DrawDwg(ByVal screenRect As RectangleF, ByVal thresholdFac As Double)
 
         Dim newDoc As CadDocument = CType(ActiveDoc1.AcadDoc, CadDocument)
-        Class1.TextObj.TextStyle = ActiveDoc1.TextStyles.GetTextStyle(f2)
+        ActiveDocHost.TextObj.TextStyle = ActiveDoc1.TextStyles.GetTextStyle(f2)
         GL.glDisable(GL.GL_BLEND)
         GL.glDisable(GL.GL_LINE_SMOOTH)
         GL.glDisable(GL.GL_POINT_SMOOTH)

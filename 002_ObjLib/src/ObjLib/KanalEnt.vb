@@ -165,7 +165,7 @@ Public Class KanalEnt
 
         ' A ByLayer weight uses the layer thickness. An explicit weight only changes the GL width
         ' when it differs from the layer's.
-        If _LineWeight <> Enums.LineWeight.ByLayer Then
+        If _LineWeight <> LineWeight.ByLayer Then
             If kalinlik <> _Layer.Kalinlik Then
                 Gl.glLineWidth(kalinlik)
                 Gl.glPointSize(kalinlik)

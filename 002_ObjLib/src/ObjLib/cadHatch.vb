@@ -19,13 +19,13 @@ Public Class cadHatch
 		Ent = acadent	' Hatch
 		DwgShowClass.EntList.Add(Me)
 		Entsharp = acadent
-		glid = GlListHelper.GetGlID()
+		glid = ActiveDocHost.GetGlID()
 	End Sub
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
 		Dim MoveXY As XY
-		MoveXY = New XY(DrawState.MoveOffset.X, DrawState.MoveOffset.Y)
-		' Every boundary is shifted by DrawState.MoveOffset; dx and dy are not used.
+		MoveXY = New XY(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y)
+		' Every boundary is shifted by A.CadDraw.MoveOffset; dx and dy are not used.
 		For Each Path As Hatch.BoundaryPath In Ent.Paths
 			If Path.IsPolyline Then
 				' polyline

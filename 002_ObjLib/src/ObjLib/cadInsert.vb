@@ -22,11 +22,11 @@ Public Class cadInsert
 		Ent = acadent	' block
 		DwgShowClass.EntList.Add(Me)
 		Entsharp = acadent
-		glid = GlListHelper.GetGlID()
+		glid = ActiveDocHost.GetGlID()
 	End Sub
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 		' dx and dy are not used. The list is rebuilt from the block's entities after the move.
-		Ent.InsertPoint += DrawState.MoveOffset
+		Ent.InsertPoint += A.CadDraw.MoveOffset
 		Gl.glDeleteLists(glid, 1)
 		Gl.glNewList(glid, Gl.GL_COMPILE)
 		Gl.glPushMatrix()
@@ -98,7 +98,7 @@ Public Class cadInsert
 					p_bottomleft = New XY(Math.Min(v1.X, p_bottomleft.X), Math.Min(v1.Y, p_bottomleft.Y))
 					p_topright = New XY(Math.Max(v1.X, p_topright.X), Math.Max(v1.Y, p_topright.Y))
 				Case ACadSharp.ObjectType.MTEXT
-					Dim cc As MText = AEnt
+					Dim cc As ACadSharp.Entities.MText = AEnt
 					Dim v1 = cc.InsertPoint
 					p_bottomleft = New XY(Math.Min(v1.X, p_bottomleft.X), Math.Min(v1.Y, p_bottomleft.Y))
 					p_topright = New XY(Math.Max(v1.X, p_topright.X), Math.Max(v1.Y, p_topright.Y))
@@ -163,8 +163,8 @@ Public Class cadInsert
 	Public Sub drawalt()
 		' The shared drawers can read these flags while block entities are drawn. InInsert is
 		' cleared at the end.
-		DrawState.InInsert = True
-		DrawState.InsertBase = Ent.InsertPoint
+		A.CadDraw.InInsert = True
+		A.CadDraw.InsertBase = Ent.InsertPoint
 
 		With Ent
 			For Each AEnt In .Block.Entities
@@ -181,57 +181,57 @@ Public Class cadInsert
 					Case ACadSharp.ObjectType.LINE
 						' The drawers in DrawState are shared. Each is pointed at the current
 						' entity before Draw, so a drawer holds the last entity set.
-						DrawState.LineDrawer.Ent = AEnt
-						DrawState.LineDrawer.Draw(False)
+						A.CadDraw.LineEntity.Ent = AEnt
+						A.CadDraw.LineEntity.Draw(False)
 					Case ACadSharp.ObjectType.LWPOLYLINE
 						' polyline
-						DrawState.LwPolylineDrawer.Ent = AEnt
-						DrawState.LwPolylineDrawer.Draw(False)
+						A.CadDraw.LwPolylineEntity.Ent = AEnt
+						A.CadDraw.LwPolylineEntity.Draw(False)
 					Case ACadSharp.ObjectType.POLYLINE_3D
 						' polyline
-						DrawState.Polyline3DDrawer.Ent = AEnt
-						DrawState.Polyline3DDrawer.Draw(False)
+						A.CadDraw.Polyline3DEntity.Ent = AEnt
+						A.CadDraw.Polyline3DEntity.Draw(False)
 					Case ACadSharp.ObjectType.POINT
-						DrawState.PointDrawer.Ent = AEnt
-						DrawState.PointDrawer.Draw(False)
+						A.CadDraw.PointEntity.Ent = AEnt
+						A.CadDraw.PointEntity.Draw(False)
 					Case ACadSharp.ObjectType.CIRCLE
-						DrawState.CircleDrawer.Ent = AEnt
-						DrawState.CircleDrawer.Draw(False)
+						A.CadDraw.CircleEntity.Ent = AEnt
+						A.CadDraw.CircleEntity.Draw(False)
 					Case ACadSharp.ObjectType.ARC
-						DrawState.ArcDrawer.Ent = AEnt
-						DrawState.ArcDrawer.Draw(False)
+						A.CadDraw.ArcEntity.Ent = AEnt
+						A.CadDraw.ArcEntity.Draw(False)
 					Case ACadSharp.ObjectType.TEXT
-						DrawState.TextDrawer.Ent = AEnt
-						DrawState.TextDrawer.Draw(False)
+						A.CadDraw.TextEntity.Ent = AEnt
+						A.CadDraw.TextEntity.Draw(False)
 
 					Case ACadSharp.ObjectType.MTEXT
-						DrawState.MTextDrawer.Ent = AEnt
-						DrawState.MTextDrawer.Draw(False)
+						A.CadDraw.MTextEntity.Ent = AEnt
+						A.CadDraw.MTextEntity.Draw(False)
 					Case ACadSharp.ObjectType.HATCH
-						DrawState.HatchDrawer.Ent = AEnt
+						A.CadDraw.HatchEntity.Ent = AEnt
 						Gl.glPushMatrix()
-						DrawState.HatchDrawer.Draw(False)
+						A.CadDraw.HatchEntity.Draw(False)
 						Gl.glPopMatrix()
 
 					Case ACadSharp.ObjectType.SOLID
-						DrawState.SolidDrawer.Ent = AEnt
+						A.CadDraw.SolidEntity.Ent = AEnt
 						Gl.glPushMatrix()
-						DrawState.SolidDrawer.Draw(False)
+						A.CadDraw.SolidEntity.Draw(False)
 						Gl.glPopMatrix()
 
 					Case ACadSharp.ObjectType.INSERT
 
 						Gl.glPushMatrix()
-						DrawState.InsertDrawer.Ent = AEnt
+						A.CadDraw.InsertEntity.Ent = AEnt
 						' A nested insert is drawn with insert_mode True and inside its own push
 						' and pop, so its transform adds to this one.
-						DrawState.InsertDrawer.Draw(True)
+						A.CadDraw.InsertEntity.Draw(True)
 						Gl.glPopMatrix()
 
 				End Select
 			Next
 		End With
-		DrawState.InInsert = False
+		A.CadDraw.InInsert = False
 	End Sub
 End Class
 End Namespace

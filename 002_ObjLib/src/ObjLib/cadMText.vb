@@ -24,13 +24,13 @@ Public Class cadMText
         Entsharp = acadent
 
 
-        ' This also sets the style of the shared Class1.TextObj, which cadText uses for drawing.
-        Dim os = CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
-        Class1.TextObj.TextStyle = os
+        ' This also sets the style of the shared ActiveDocHost.TextObj, which cadText uses for drawing.
+        Dim os = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
+        ActiveDocHost.TextObj.TextStyle = os
         At.TextStyle = os
 
         ' The list id must exist before regentext compiles into it.
-        myGLid = Class1.GetGlID()
+        myGLid = ActiveDocHost.GetGlID()
 
         regentext()
 
@@ -42,13 +42,13 @@ Public Class cadMText
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
         ' Draw keeps showing the old position until regentext recompiles the list.
-        Ent.InsertPoint += A.D.ant
+        Ent.InsertPoint += A.CadDraw.MoveOffset
 
     End Sub
 
     ''' <summary>
     ''' This frees the id's previous contents and records a fresh list. The size test uses
-    ''' Class1.scaleFactor as it is now, so zooming does not switch between text and outline until
+    ''' ActiveDocHost.scaleFactor as it is now, so zooming does not switch between text and outline until
     ''' the next call.
     ''' </summary>
     Public Sub regentext()
@@ -70,10 +70,10 @@ Public Class cadMText
     Public Sub drawalt()
         ' This is fetched once and then used as the fallback when the entity's own style is not
         ' found.
-        If txtStyle Is Nothing Then txtStyle = CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
+        If txtStyle Is Nothing Then txtStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
 
         With Ent
-            If .Height * Class1.scaleFactor > 10 Then
+            If .Height * ActiveDocHost.scaleFactor > 10 Then
 
                 With At
 
@@ -83,14 +83,14 @@ Public Class cadMText
                     ' entity's style.
                     If At.TextStyle Is Nothing Then
 
-                        If CallByName(CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
-                            At.TextStyle = CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
+                        If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
+                            At.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
                             At.TextStyle = txtStyle
                         End If
                     ElseIf At.TextStyle.Name <> Ent.Style.Name Then
-                        If CallByName(CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
-                            At.TextStyle = CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
+                        If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
+                            At.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
                             At.TextStyle = txtStyle
                         End If

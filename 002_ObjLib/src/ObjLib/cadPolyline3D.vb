@@ -26,7 +26,7 @@ Public Class cadPolyline3D
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
 
-        Dim ant As CSMath.XYZ = New CSMath.XYZ(A.D.ant.X, A.D.ant.Y, A.D.ant.Z)
+        Dim ant As CSMath.XYZ = New CSMath.XYZ(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y, A.CadDraw.MoveOffset.Z)
         For Each v As Vertex3D In Ent.Vertices
 
 
@@ -110,7 +110,7 @@ Public Class cadPolyline3D
                 Dim pnext = acPoly.Vertices.Item(ip + 1)
 
 
-                A.D.DrawLineSS_LTScale(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
+                A.CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
 
 
 
@@ -122,7 +122,7 @@ Public Class cadPolyline3D
                 Dim pnext = acPoly.Vertices.Item(0)
 
 
-                A.D.DrawLineSS_LTScale(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
+                A.CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
 
 
             End If
@@ -151,7 +151,7 @@ Public Class cadPolyline3D
         p3.X = centerPoint.X + h * XAxis.X
         p3.Y = centerPoint.Y + h * XAxis.Y
 
-        A.D.DrawArc(New Vector(StartPoint.X, StartPoint.Y, 0.0), p3, New Vector(endPoint.X, endPoint.Y, 0.0))
+        A.CadDraw.DrawArc3Points(New Vector(StartPoint.X, StartPoint.Y, 0.0), p3, New Vector(endPoint.X, endPoint.Y, 0.0))
 
     End Sub
 

@@ -76,7 +76,7 @@ Public Class cadText
 
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
-        Ent.InsertPoint += A.D.ant
+        Ent.InsertPoint += A.CadDraw.MoveOffset
 
 
     End Sub
@@ -97,16 +97,16 @@ Public Class cadText
         With Ent
             ' Height 2.5 is drawn as text at a scale factor of 5 (12.5), but becomes an outline at
             ' a factor of 3 (7.5).
-            If .Height * Class1.scaleFactor > 10 Then
+            If .Height * ActiveDocHost.scaleFactor > 10 Then
 
 
-                With Class1.TextObj
-                    ' Class1.TextObj is shared, so each text sets its fields before drawing. The
+                With ActiveDocHost.TextObj
+                    ' ActiveDocHost.TextObj is shared, so each text sets its fields before drawing. The
                     ' style is fetched only when the name differs.
-                    If Class1.TextObj.TextStyle.Name <> Ent.Style.Name Then
+                    If ActiveDocHost.TextObj.TextStyle.Name <> Ent.Style.Name Then
 
-                        If CallByName(CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
-                            .TextStyle = CallByName(Class1.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
+                        If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
+                            .TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
                             .TextStyle = txtStyle
                         End If
