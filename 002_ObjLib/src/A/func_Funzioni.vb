@@ -151,7 +151,7 @@ Module CadDraw
             Else
                 ' When start is greater than end, the counter-clockwise arc wraps through 0. In
                 ' that case pt2 is inside the arc if it lies above start or below end.
-                If Not (middleanglecircle > startinganglecircle And middleanglecircle < 2 * PI) AndAlso Not (middleanglecircle > 0 And middleanglecircle < endinganglecircle) Then
+                If Not (middleanglecircle > startinganglecircle And middleanglecircle < 2 * PI) AndAlso Not (middleanglecircle >= 0 And middleanglecircle < endinganglecircle) Then
                     Dim temp As Double
                     temp = startinganglecircle
                     startinganglecircle = endinganglecircle
