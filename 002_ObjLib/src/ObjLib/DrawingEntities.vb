@@ -221,7 +221,8 @@ Public Class TextObj
     End Sub
 
     Public Overrides Sub drawalt()
-        SetGlColor()
+        ' The shared drawer (ActiveDocHost.TextObj) has no colour of its own: it keeps its caller's.
+        If _Color IsNot Nothing Then SetGlColor()
         DrawText(textStr, Origin, FontSize, If(Backward, -WidthFactor, WidthFactor), Angle.Z)
     End Sub
 
