@@ -1,5 +1,6 @@
 ' Example: does the host's part of opening, indexing, culling, drawing and moving a drawing with
-' ObjLib's DWG viewer. Usage: ObjLibExample.exe <drawing> <dx> <dy>
+' ObjLib's DWG viewer, then of placing, drawing and exploding a cable trench.
+' Usage: ObjLibExample.exe <drawing> <dx> <dy>
 Imports System.Drawing
 Imports ObjLib
 Imports Tao.OpenGl
@@ -42,5 +43,27 @@ Module Program
         Console.WriteLine("Moved by ({0}, {1}): first entity box {2}", dx, dy, Box(DwgShowClass.EntList(0).BBox))
         DwgShowClass.ZoomExtent()
         Console.WriteLine("Zoom extent: view size {0}, snap point ({1}, {2})", host.GetActiveLViewPort().ViewSize.X, host.GetActiveLViewPort().SnapPoint.X, host.GetActiveLViewPort().SnapPoint.Y)
+
+        ' A cable trench on a layer of the host's document: the host holds its ByLayer line type and
+        ' the layer the trench's constructor looks up, both under their (hidden) names.
+        host.Cy.dM(New CizgiTipi With {.name = My_Language.cb}, My_Language.cb)
+        Dim layer As New Layers With {.Name = My_Language.BW, .LineType = New CizgiTipi With {.name = "Continuous"}}
+        host.Cx.CW.Add(layer.Name, layer)
+        Dim trench As New KanalEnt(New Vector(500, 0), New Vector(1, 1, 1), New Vector(0, 0, 0), "", 1, layer, New AciColor(256), layer.LineType, LineWeight.ByLayer)
+        ' Entries: name; group; -; diameter in tenths; parts of which 2 is the rows and 6 the groups.
+        trench.Kablolar.AddRange({"N2XSY;1;0;50;0|0|1|0|0|0|1", "N2XSY;1;0;50;0|0|1|0|0|0|1", "NYY;0;0;120;0|0|2|0|0|0|1"})
+        trench.og_ag_yanyana = True
+        trench.KanalBoyut.Z = 80
+        trench.kablolar_poly_list = New List(Of PolyLineObj)
+        Gl.Primitives.Clear()
+        trench.Draw()
+        trench.BBoxupdate()
+        Console.WriteLine("Trench at ({0}, {1}): {2} cables, width {3} (top {4}), box {5}; drawn {6} primitives",
+                          trench.Origin.X, trench.Origin.Y, trench.KabloSayAdedi, trench.KanalBoyut.X, trench.KanalBoyut.Y, Box(trench.BOundingBox), Gl.Primitives.Count)
+        trench.Explode()
+        Console.WriteLine("Exploded: its layer holds {0} entities", layer.CollectionEntities.Count)
+        For Each kind In layer.CollectionEntities.Select(Function(h) Runtime.InteropServices.GCHandle.FromIntPtr(h).Target).GroupBy(Function(o) o.GetType().Name)
+            Console.WriteLine("  {0,-11} {1}", kind.Key, kind.Count())
+        Next
     End Sub
 End Module
