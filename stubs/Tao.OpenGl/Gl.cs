@@ -24,6 +24,7 @@ namespace Tao.OpenGl
             public bool Stippled;
             public int PolygonMode;
             public readonly List<double[]> Vertices = new List<double[]>();
+            public readonly List<float[]> TexCoords = new List<float[]>();
         }
 
         /// <summary>What was drawn (not compiled) since the last Reset.</summary>
@@ -79,7 +80,7 @@ namespace Tao.OpenGl
         public static void glVertex2d(double x, double y) => Vertex(x, y, 0);
         public static void glVertex3f(float x, float y, float z) => Vertex(x, y, z);
         public static void glVertex3d(double x, double y, double z) => Vertex(x, y, z);
-        public static void glTexCoord2f(float s, float t) { }
+        public static void glTexCoord2f(float s, float t) => Do(() => open?.TexCoords.Add(new[] { s, t }));
         public static void glColor3f(float r, float g, float b) => glColor4f(r, g, b, 1);
         public static void glColor4f(float r, float g, float b, float a) => Do(() => color = new[] { r, g, b, a });
         public static void glLineWidth(float width) => Do(() => lineWidth = width);

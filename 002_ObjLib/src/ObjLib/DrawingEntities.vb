@@ -319,6 +319,11 @@ Public Class Mtext
         Dim h As Double = FontSize * (1 + Math.Max(0, lines.Count - 1) * MlineSpacing * 5 / 3)
         BOundingBox = New RectangleF(CSng(Origin.X), CSng(Origin.Y - h), CSng(w), CSng(h))
     End Sub
+
+    Public Overrides Sub Clone(ByRef copy As Entity)
+        MyBase.Clone(copy)
+        CType(copy, Mtext).lines = New List(Of String)(lines)
+    End Sub
 End Class
 
 ''' <summary>
