@@ -38,7 +38,6 @@ namespace ACadSharp.Entities
     {
         None = 0,
         Closed = 1,
-        Plinegen = 128,
     }
 
     /// <summary>A 2D polyline; each vertex may carry a bulge (tan of a quarter of the arc angle) and widths.</summary>
@@ -65,13 +64,10 @@ namespace ACadSharp.Entities
     {
         None = 0,
         Closed = 1,
-        CurveFit = 2,
-        SplineFit = 4,
         Is3D = 8,
         PolygonMesh = 16,
         ClosedPolygonMeshInN = 32,
         PolyfaceMesh = 64,
-        ContinuousLinetype = 128,
     }
 
     /// <summary>A POLYLINE with bit 8 (3D) set, with its VERTEX records.</summary>
