@@ -20,7 +20,7 @@ namespace DxfLib
         public object opendxf(string FileName, object myMainForm1, object MyActivedoc1, object ToolStripKoordinat1, ref int ToplamEnt, bool mapConvert1, int KaynakEpsg1, int HedefEpgs1)
         {
             Vector vector = default(Vector);
-            DxfState.mapConvert = mapConvert1;
+            DxfState.ConvertMap = mapConvert1;
             if (MyActivedoc1 != null)
             {
                 // Save the document's projection vector before anything changes it. It is written
@@ -35,15 +35,15 @@ namespace DxfLib
             checked
             {
                 Vector proj;
-                if (DxfState.mapConvert)
+                if (DxfState.ConvertMap)
                 {
-                    DxfState.KaynakEPSG = KaynakEpsg1;
-                    DxfState.HedefEPSG = HedefEpgs1;
+                    DxfState.SourceEpsg = KaynakEpsg1;
+                    DxfState.TargetEpsg = HedefEpgs1;
                 }
                 else if (Conversions.ToBoolean(NewLateBinding.LateGet(MyActivedoc1, null, StringTable.Text8(), new object[0], null, null, null)))
                 {
-                    DxfState.KaynakEPSG = 0;
-                    DxfState.HedefEPSG = 0;
+                    DxfState.SourceEpsg = 0;
+                    DxfState.TargetEpsg = 0;
                     if (MyActivedoc1 != null)
                     {
                         object drawing = NewLateBinding.LateGet(NewLateBinding.LateGet(MyActivedoc1, null, StringTable.Text5(), new object[0], null, null, null), null, StringTable.Text6(), new object[0], null, null, null);
@@ -63,9 +63,9 @@ namespace DxfLib
                 entityHandle = 0L;
                 // The stored setting defaults to true when it is missing.
                 hasEntityData = Conversions.ToBoolean(Interaction.GetSetting(StringTable.Text9(), StringTable.Text10(), StringTable.Text11(), Conversions.ToString(true)));
-                if (DxfState.mapConvert)
+                if (DxfState.ConvertMap)
                 {
-                    DxfState.KDPLprj = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(ActiveDocHost.ActiveMainform1, null, StringTable.Text12(), new object[0], null, null, null));
+                    DxfState.Converter = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(ActiveDocHost.ActiveMainform1, null, StringTable.Text12(), new object[0], null, null, null));
                 }
 
                 pendingObject = RuntimeHelpers.GetObjectValue(myMainForm1);

@@ -110,7 +110,7 @@ namespace DxfLib
             dxfsaveTables(writer);
             dxfsaveBlocks(writer);
             dxfsaveEntities(writer);
-            dxfsaveobjects(writer);
+            SaveObjects(writer);
             dxfEof(writer);
             writer.Close();
         }
