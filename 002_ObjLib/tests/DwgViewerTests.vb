@@ -233,8 +233,17 @@ Public Class DwgViewerTests
         Assert.Equal({0.0, 4, 6, 10, 12, 16, 18, 22, 24, 25}, xs)
     End Sub
 
+    ''' <summary>The area of triangles sent twice each, the second time reversed.</summary>
+    Private Shared Function TriangleArea(ByVal v As List(Of Double())) As Double
+        Dim area As Double = 0
+        For t As Integer = 0 To v.Count - 1 Step 6
+            area += Math.Abs((v(t + 1)(0) - v(t)(0)) * (v(t + 2)(1) - v(t)(1)) - (v(t + 2)(0) - v(t)(0)) * (v(t + 1)(1) - v(t)(1))) / 2
+        Next
+        Return area
+    End Function
+
     <Fact>
-    Public Sub HatchFillsAConcaveOutlineWithEarTriangles()
+    Public Sub HatchAndSolidFillTheirOutlinesWithEarTriangles()
         ' An L-shaped polyline boundary: six corners, area 300.
         DwgShowClass.open_file_name(Drawing(0, "HATCH", 8, "0", 2, "SOLID", 70, 1, 91, 1, 92, 2, 72, 0, 73, 1, 93, 6,
             10, 0, 20, 0, 10, 20, 20, 0, 10, 20, 20, 10, 10, 10, 20, 10, 10, 10, 20, 20, 10, 0, 20, 20, 97, 0, 75, 1, 76, 1, 98, 0))
@@ -243,11 +252,13 @@ Public Class DwgViewerTests
         Dim v = Gl.Primitives.Single().Vertices
         ' Each triangle is sent twice, the second time reversed: 4 triangles, 24 vertices.
         Assert.Equal(24, v.Count)
-        Dim area As Double = 0
-        For t As Integer = 0 To v.Count - 1 Step 6
-            area += Math.Abs((v(t + 1)(0) - v(t)(0)) * (v(t + 2)(1) - v(t)(1)) - (v(t + 2)(0) - v(t)(0)) * (v(t + 1)(1) - v(t)(1))) / 2
-        Next
-        Assert.Equal(300.0, area, 6)
+        Assert.Equal(300.0, TriangleArea(v), 6)
+
+        ' A solid's corners run 1, 2, 4, 3 round its outline: the 20 x 10 one fills its whole area.
+        DwgShowClass.open_file_name(Drawing(0, "SOLID", 8, "0", 10, 0, 20, 0, 11, 20, 21, 0, 12, 0, 22, 10, 13, 20, 23, 10))
+        Gl.Reset()
+        DwgShowClass.EntList(0).Draw(False)
+        Assert.Equal(200.0, TriangleArea(Gl.Primitives.Single().Vertices), 6)
     End Sub
 End Class
 End Namespace

@@ -70,17 +70,13 @@ Public Class cadSolid : Inherits cadEntity
 
     End Sub
     ''' <summary>
-    ''' Vertices go out in stored corner order; GL_POLYGON fills correctly only when that order
-    ''' traces a convex outline.
+    ''' A solid's outline runs first, second, fourth, third corner; it is filled in triangles, so a
+    ''' concave outline fills correctly too.
     ''' </summary>
     Public Sub drawalt()
         With Ent
-            Gl.glBegin(Gl.GL_POLYGON)
-            Gl.glVertex2f(.FirstCorner.X, .FirstCorner.Y)
-            Gl.glVertex2f(.SecondCorner.X, .SecondCorner.Y)
-            Gl.glVertex2f(.ThirdCorner.X, .ThirdCorner.Y)
-            Gl.glVertex2f(.FourthCorner.X, .FourthCorner.Y)
-            Gl.glEnd()
+            drawfilled(New List(Of Vector) From {New Vector(.FirstCorner.X, .FirstCorner.Y), New Vector(.SecondCorner.X, .SecondCorner.Y),
+                                                 New Vector(.FourthCorner.X, .FourthCorner.Y), New Vector(.ThirdCorner.X, .ThirdCorner.Y)})
         End With
     End Sub
     Private Sub drawfilled(ByVal DrawPts As List(Of Vector))
