@@ -126,11 +126,8 @@ Public Class PolyLineObj
     Public Overrides Sub Draw()
         If GlID <> 0 Then
             Gl.glCallList(GlID)
-        ElseIf _Filled Then
-            Drawaltfilled()
-            If _Border Then drawalt()
         Else
-            drawalt()
+            DrawAsSet()
         End If
     End Sub
 
@@ -138,13 +135,18 @@ Public Class PolyLineObj
         If GlID = 0 Then Exit Sub
         Gl.glDeleteLists(GlID, 1)
         Gl.glNewList(GlID, Gl.GL_COMPILE)
+        DrawAsSet()
+        Gl.glEndList()
+    End Sub
+
+    ''' <summary>The fill, then the border where set; or the outline alone.</summary>
+    Private Sub DrawAsSet()
         If _Filled Then
             Drawaltfilled()
             If _Border Then drawalt()
         Else
             drawalt()
         End If
-        Gl.glEndList()
     End Sub
 
     Public Overrides Sub BBoxupdate()
