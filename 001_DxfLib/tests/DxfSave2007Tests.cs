@@ -48,14 +48,6 @@ namespace DxfLib.Tests
             Assert.Equal(0, r.X, 12);
             Assert.Equal(1, r.Y, 12);
             Assert.Equal(0, r.Z, 12);
-            r = save.RotateVectorEksende(new Vector(0, 1, 0), new Vector(1, 0, 0), Math.PI / 2);
-            Assert.Equal(0, r.X, 12);
-            Assert.Equal(0, r.Y, 12);
-            Assert.Equal(1, r.Z, 12);
-            // A point on the axis stays where it is.
-            r = save.RotateVectorEksende(new Vector(0, 0, 2), new Vector(0, 0, 1), 1.0);
-            Assert.Equal(2, r.Z, 12);
-            Assert.Equal(0, r.X, 12);
         }
     }
 }

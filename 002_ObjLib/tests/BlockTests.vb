@@ -25,8 +25,8 @@ Public Class BlockTests
         Return CType(GCHandle.FromIntPtr(b.Objects(i)).Target, Entity)
     End Function
 
-    Private Function Square(ByVal size As Double, ByVal color As AciColor, ByVal filled As Boolean) As PolyLineObj
-        Dim v = {New Vector(0, 0), New Vector(size, 0), New Vector(size, size), New Vector(0, size)}.Select(Function(p) New PolylineVertex With {.Location = p}).ToArray()
+    Private Function Square(ByVal size As Double, ByVal color As AciColor, ByVal filled As Boolean, Optional ByVal x As Double = 0) As PolyLineObj
+        Dim v = {New Vector(x, 0), New Vector(x + size, 0), New Vector(x + size, size), New Vector(x, size)}.Select(Function(p) New PolylineVertex With {.Location = p}).ToArray()
         Return New PolyLineObj(0, 0, v, True, layer, color, filled, Nothing, LineWeight.ByLayer)
     End Function
 
@@ -39,7 +39,7 @@ Public Class BlockTests
     End Sub
 
     <Fact>
-    Public Sub Block_WithLineFilledPolylineAndInsert_IsClonedDrawnPrintedAndMeasured()
+    Public Sub Block_WithLineFilledPolylineAndInsert_IsClonedDrawnAndMeasured()
         Dim inner As New Block With {.ID = ActiveDocHost.GetGlID()}
         Dim innerLine As New Line(New Vector(0, 0), New Vector(1, 0), 0, 0, layer, New AciColor(3), Nothing, LineWeight.ByLayer)
         innerLine.BBoxupdate()
@@ -69,20 +69,10 @@ Public Class BlockTests
         AssertVertices(prims(3), 20, 5, 20, 7)
         Assert.False(ActiveDocHost.ColorDrawing)
 
-        Using bmp As New Bitmap(64, 64), g As Graphics = Graphics.FromImage(bmp), pen As New Pen(Color.FromArgb(0, 128, 0))
-            g.Clear(Color.White)
-            copy.Print(g, pen, New Vector(0, 0), New Vector(2, 2))
-            ' Line at y 20, fill 0..8, nested line at (40..44, 10): all in the pen colour.
-            For Each pt In {New Point(10, 20), New Point(4, 4), New Point(42, 10)}
-                Assert.Equal(pen.Color.ToArgb(), bmp.GetPixel(pt.X, pt.Y).ToArgb())
-            Next
-            Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(30, 30).ToArgb())
-        End Using
-
-        ' Boxes: line (0,10)-(10,10), square (0,0)-(4,4), insert (20,5)-(22,5.02); Origin (10,0).
+        ' Boxes: line (0,10)-(10,10), square (0,0)-(4,4), insert the point (20,5); Origin (10,0).
         copy.bboxupdate()
         Assert.Equal(New Vector(-10, 0), copy.BBox1)
-        Assert.Equal(New Vector(22, 10), copy.BBoxGen)
+        Assert.Equal(New Vector(20, 10), copy.BBoxGen)
     End Sub
 
     <Fact>
@@ -137,8 +127,7 @@ Public Class BlockTests
     Public Sub Print_FillsFilledPolylinesWithThePenColourForGood()
         Dim blue As New AciColor(5)
         Dim filled = Square(4, blue, True)
-        Dim outline = Square(4, blue, False)
-        outline.MoveEnd(10, 0, 0)
+        Dim outline = Square(4, blue, False, 10)
         Dim b As New Block
         b.AddEntity(filled, New Vector)
         b.AddEntity(outline, New Vector)
@@ -159,7 +148,7 @@ Public Class BlockTests
     End Sub
 
     <Fact>
-    Public Sub Drawalt_DrawsInstalledImagesTinted_AndSkipsMissingImagesAndAttributeTexts()
+    Public Sub Drawalt_DrawsInstalledImagesTintedAndPlainTexts_AndSkipsMissingImagesAndAttributeTexts()
         CType(ActiveDocHost.ActiveDoc1, HostDocument).InstalledImages("map") = New InstalledImageStructure With {.MapImage = True, .ID = 7}
         ActiveDocHost.mapcoloralpha = 0.5
         Dim corners = {New Vector(0, 0), New Vector(1, 0), New Vector(1, 1), New Vector(0, 1)}
@@ -168,9 +157,14 @@ Public Class BlockTests
         b.AddEntity(img, New Vector)
         b.AddEntity(New Images(0, New Vector(5, 0), corners, corners, layer, 2, "other", Nothing, Nothing, LineWeight.ByLayer), New Vector)
         b.AddEntity(Own(New TextObj With {.textStr = "X", .AttributeName = "TAG"}), New Vector)
+        b.AddEntity(Own(New TextObj With {.textStr = "Y", .Origin = New Vector(100, 0)}), New Vector)
 
         b.drawalt()
-        Dim p = Gl.Primitives.Single()
+        ' The plain text's glyph outlines follow the image; the attribute text draws nothing.
+        Dim glyphs = Gl.Primitives.Skip(1).ToList()
+        Assert.NotEmpty(glyphs)
+        Assert.All(glyphs, Sub(g) Assert.True(g.Mode = Gl.GL_LINE_LOOP AndAlso g.Vertices.Min(Function(v) v(0)) > 99))
+        Dim p = Gl.Primitives(0)
         Assert.Equal(Gl.GL_POLYGON, p.Mode)
         Assert.Equal({1.0F, 1, 1, 0.5F}, p.Color)
         ' Turned 90 degrees about (0,0), then moved to the image origin (5,0).

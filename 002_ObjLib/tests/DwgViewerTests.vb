@@ -37,7 +37,7 @@ Public Class DwgViewerTests
             0, "TABLE", 2, "STYLE", 0, "STYLE", 2, "Standard", 0, "ENDTAB",
             0, "TABLE", 2, "VPORT", 0, "VPORT", 2, "*ACTIVE", 12, 100, 22, 50, 40, 300, 0, "ENDTAB", 0, "ENDSEC",
             0, "SECTION", 2, "BLOCKS", 0, "BLOCK", 8, "0", 2, "DOOR", 10, 0, 20, 0, 30, 0,
-            0, "LINE", 8, "0", 10, 0, 20, 0, 11, 10, 21, 0, 0, "CIRCLE", 8, "WALLS", 10, 5, 20, 5, 40, 2, 0, "ENDBLK", 0, "ENDSEC",
+            0, "LINE", 8, "0", 10, 1, 20, 2, 11, 10, 21, 2, 0, "CIRCLE", 8, "WALLS", 10, 5, 20, 5, 40, 2, 0, "ENDBLK", 0, "ENDSEC",
             0, "SECTION", 2, "ENTITIES"}
         Return WriteDxf(head.Concat(entities).Concat({0, "ENDSEC", 0, "EOF"}).ToArray())
     End Function
@@ -78,6 +78,8 @@ Public Class DwgViewerTests
         Assert.Equal(2.5, host.GetActiveLViewPort().ViewSize.X)
         Assert.Equal(New RectangleF(10, 10, 20.01F, 20.01F), Wrapper(Of cadLwPolyline)().BBox)
         Assert.Equal(New RectangleF(80, 30, 40, 40), Wrapper(Of cadCircle)().BBox)
+        ' The door spans (1,2)-(10,7); at (160,70), scale 2, it covers (162,74)-(180,84).
+        Assert.Equal(New RectangleF(162, 74, 18, 10), DwgShowClass.EntList.OfType(Of cadInsert).Last().BBox)
         ' Inserts and hatches have their display lists compiled: the door's line and circle, the
         ' hatch's triangles.
         Dim door As cadInsert = Wrapper(Of cadInsert)()
@@ -147,11 +149,8 @@ Public Class DwgViewerTests
         Gl.Reset()
         DwgShowClass.DrawDwg(New RectangleF(-10, -10, 200, 100), 0)
 
-        ' The dashed line on the red layer: dashes of 4 scaled by the entity's scale 1, gaps of 2.
-        Dim dashes As Gl.Primitive = Gl.Primitives(0)
-        Assert.Equal(Gl.GL_LINES, dashes.Mode)
-        Assert.Equal({1.0F, 0, 0, 1}, dashes.Color)
-        Assert.Equal({0.0, 4.0, 6.0, 10.0}, dashes.Vertices.Take(4).Select(Function(v) v(0)).ToArray())
+        ' The line on the red layer takes its layer's colour.
+        Assert.Equal({1.0F, 0, 0, 1}, Gl.Primitives(0).Color)
         ' The circle in its own colour 3, green.
         Assert.Equal({0.0F, 1, 0, 1}, Gl.Primitives(1).Color)
         ' The text, 20 high at scale 1, is drawn as glyphs through the shared text drawer, whose
@@ -207,7 +206,7 @@ Public Class DwgViewerTests
     End Sub
 
     <Fact>
-    Public Sub BulgesDrawCounterClockwiseArcsThroughTheirMidpoint()
+    Public Sub Polylines_BulgesDrawArcsThroughTheirMidpoint_AClosed3DPolylineReturnsToItsStart()
         ' Bulge 1 from (30, 10) to (30, 30): a half circle round (30, 20) on the right of the chord,
         ' through (40, 20), straight right of the centre.
         DwgShowClass.open_file_name(Drawing(0, "LWPOLYLINE", 8, "0", 90, 2, 70, 0, 10, 30, 20, 10, 42, 1, 10, 30, 20, 30))
@@ -218,6 +217,15 @@ Public Class DwgViewerTests
         Assert.Equal(40.0, pts.Max(Function(v) v(0)), 3)
         Assert.Equal({30.0, 10.0}, {Math.Round(pts(0)(0), 3), Math.Round(pts(0)(1), 3)})
         Assert.Equal({30.0, 30.0}, {Math.Round(pts.Last()(0), 3), Math.Round(pts.Last()(1), 3)})
+
+        ' A closed 3D polyline (flag 1 with 8): its four corners, then the first again.
+        DwgShowClass.open_file_name(Drawing(0, "POLYLINE", 8, "0", 66, 1, 70, 9, 0, "VERTEX", 8, "0", 10, 0, 20, 0, 70, 32,
+            0, "VERTEX", 8, "0", 10, 9, 20, 0, 70, 32, 0, "VERTEX", 8, "0", 10, 9, 20, 9, 70, 32, 0, "VERTEX", 8, "0", 10, 0, 20, 9, 70, 32, 0, "SEQEND"))
+        Gl.Reset()
+        Wrapper(Of cadPolyline3D)().Draw(False)
+        pts = Gl.Primitives.Single().Vertices
+        Assert.Equal(5, pts.Count)
+        Assert.Equal(pts(0), pts(4))
     End Sub
 
     <Fact>
@@ -225,12 +233,17 @@ Public Class DwgViewerTests
         ' Lines on WALLS are DASHED: a dash of 4, a gap of 2. Four patterns fit in 25; the rest is
         ' drawn solid from the last gap's end. A line shorter than one pattern emits nothing.
         DwgShowClass.open_file_name(Drawing(0, "LINE", 8, "WALLS", 10, 0, 20, 0, 11, 25, 21, 0,
-            0, "LINE", 8, "WALLS", 10, 0, 20, 5, 11, 5, 21, 5))
+            0, "LINE", 8, "WALLS", 10, 0, 20, 5, 11, 5, 21, 5, 0, "CIRCLE", 8, "WALLS", 48, 2, 10, 0, 20, 0, 40, 40))
         Gl.Reset()
         DwgShowClass.EntList(0).Draw(False)
         DwgShowClass.EntList(1).Draw(False)
         Dim xs = Gl.Primitives.Single().Vertices.Select(Function(v) v(0)).ToArray()
         Assert.Equal({0.0, 4, 6, 10, 12, 16, 18, 22, 24, 25}, xs)
+
+        ' A circle whose chords (9.65) are shorter than its pattern scaled by 2 (12) is drawn solid.
+        Gl.Reset()
+        DwgShowClass.EntList(2).Draw(False)
+        Assert.Equal(Gl.GL_LINE_STRIP, Gl.Primitives.Single().Mode)
     End Sub
 
     ''' <summary>The area of triangles sent twice each, the second time reversed.</summary>

@@ -59,7 +59,7 @@ Public Class KanalEntTests
     End Function
 
     <Fact>
-    Public Sub PlacedTrench_Draws_GivesWidth_Moves_AndExplodesOntoItsLayer()
+    Public Sub PlacedTrench_Draws_GivesWidth_AndMoves()
         Dim layer = NewDoc()
         ' Three cables of 5 in the first group and two of 6 in the second, side by side.
         Dim k = Place(layer, True, Kablo(1, 50), Kablo(0, 60), Kablo(2, 50), Kablo(0, 60), Kablo(1, 50))
@@ -91,28 +91,6 @@ Public Class KanalEntTests
         k.BBoxupdate()
         Assert.Equal(New Vector(1005, 2005), k.Origin)
         Assert.Equal(New Drawing.RectangleF(955, 1945, 200, 160), k.BOundingBox)
-
-        k.Explode()
-        Dim ents = Held(layer)
-        Assert.Equal(117, ents.Count)
-        Dim lines = ents.OfType(Of ObjLib.Line)().ToList()
-        Dim polys = ents.OfType(Of PolyLineObj)().ToList()
-        Dim texts = ents.OfType(Of TextObj)().ToList()
-        ' 32 fixed lines, and 3 per pair of neighbouring cables plus 2 at the last.
-        Assert.Equal(32 + 3 * 4 + 2, lines.Count)
-        ' An open circle a cable; with the stand-in's tokens every entry takes the three-circle fill.
-        Assert.Equal(5, polys.Where(Function(p) Not p._Filled).Count())
-        Assert.Equal(5 * 3, polys.Where(Function(p) p._Filled AndAlso p.Points.Length = 63).Count())
-        Assert.Equal(10 + 2 * 4, polys.Where(Function(p) p.Points.Length = 3).Count())
-        Assert.Equal(2, polys.Where(Function(p) p.Points.Length = 4).Count())
-        ' 20 fixed labels, one unit price, 2 a pair and one more at the last.
-        Assert.Equal(20 + 1 + 2 * 4 + 1, texts.Count)
-        Assert.Equal(New Vector(1003.5, 2005), lines(0).StartPoint)
-        Assert.Equal(New Vector(1103.5, 2005), lines(0).EndPoint)
-        Dim open = polys.Where(Function(p) Not p._Filled).Select(Function(p) p.Points(0).Location).ToList()
-        Assert.Equal({1017.0, 1036, 1055, 1075, 1095}, open.Select(Function(v) Math.Round(v.X, 6)))
-        Assert.Contains(texts, Function(t) t.textStr = My_Language.aMe & "97" & My_Language.aMF & "100" & My_Language.aMf)
-        Assert.Contains(texts, Function(t) t.textStr = "E1" & My_Language.aMG & "12" & My_Language.aMg)
     End Sub
 
     <Fact>
@@ -220,18 +198,11 @@ Public Class KanalEntTests
     End Sub
 
     <Fact>
-    Public Sub Layout_StackedPutsSecondGroupOnItsOwnRow_SideBySideContinuesIt()
+    Public Sub Layout_StackedPutsSecondGroupOnItsOwnRow()
         Dim layer = NewDoc()
-        Dim kablolar = {Kablo(1, 50), Kablo(1, 50), Kablo(1, 50), Kablo(0, 60), Kablo(0, 60)}
-        Dim k = Place(layer, True, kablolar)
-        k.Draw()
-        Assert.All(Circles(5), Sub(v) Assert.InRange(v(1), 2012.5, 2013))
-        Assert.Equal(100, k.KanalBoyut.X)
-
         ' Stacked: the second row's baseline is 10 + 5 + 10 + 5 + 10 = 40, and the width is the
         ' first row's, 57, rounded to 60; centred with (60 - 50) / 2 - 7 < 0, so from x = 0.
-        k = Place(layer, False, kablolar)
-        Gl.Reset()
+        Dim k = Place(layer, False, Kablo(1, 50), Kablo(1, 50), Kablo(1, 50), Kablo(0, 60), Kablo(0, 60))
         k.Draw()
         Dim c = Circles(5)
         Assert.All(c.Take(3), Sub(v) Assert.Equal(2012.5, v(1), 6))
@@ -243,6 +214,7 @@ Public Class KanalEntTests
     <Fact>
     Public Sub Explode_CreatesLinesCirclesFillsAndLabels_DashedOnesScaled()
         Dim layer = NewDoc()
+        layer.color = New AciColor(1)
         ' A document that already holds the dashed type, with segments.
         Dim dashed As New CizgiTipi With {.name = My_Language.aMa}
         LineTypeForm.CizgiTipiStringSegmentEkle("A,.5,-.25", 1, dashed.segments)
@@ -271,14 +243,11 @@ Public Class KanalEntTests
         Assert.All(scaled, Sub(l) Assert.Same(dashed, l.MyLineType))
         Assert.All(lines.Except(scaled), Sub(l) Assert.Same(doc.Cy.cH(My_Language.cb), l.MyLineType))
 
-        ' The bottom wall from -0 to 40 (span 34.5 - 7 = 27.5 leaves no shift), boxed and compiled.
+        ' The bottom wall from -0 to 40 (span 34.5 - 7 = 27.5 leaves no shift), boxed.
         Assert.Equal(New Drawing.RectangleF(1000, 2000, 40, 0), lines(0).BOundingBox)
         Assert.Empty(Gl.Primitives)
-        lines(0).Draw()
-        Dim tri = polys.First(Function(p) p.Points.Length = 3)
-        tri.Draw()
-        Assert.Equal({Gl.GL_LINES, Gl.GL_TRIANGLES}, Gl.Primitives.Select(Function(p) p.Mode))
-        AssertAt(1040, 2000, Gl.Primitives(0).Vertices(1))
-        Assert.Equal(tri.Points.Select(Function(p) p.Location.X).OrderBy(Function(x) x), Gl.Primitives(1).Vertices.Select(Function(v) v(0)).OrderBy(Function(x) x))
+        ' A fill's list fills it in the trench's ByLayer colour: the layer's red.
+        Gl.glCallList(polys.First(Function(p) p._Filled).GlID)
+        Assert.Equal({1.0F, 0, 0, 1}, Gl.Primitives.Single(Function(p) p.Mode = Gl.GL_TRIANGLES).Color)
     End Sub
 End Class

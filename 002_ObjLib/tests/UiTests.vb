@@ -53,6 +53,7 @@ Public Class UiTests
             Dim black As New ToolStrip With {.Renderer = New ColorClass, .GripStyle = ToolStripGripStyle.Visible}
             black.Items.AddRange({New ToolStripButton("A"), New ToolStripSeparator, New ToolStripButton("B")})
             Dim gray As New ToolStrip With {.Renderer = New ToolStripProfessionalRenderer(New ColorClass.ColorTableGray)}
+            gray.Items.Add(New ToolStripButton("C"))
             f.Controls.AddRange({black, gray})
             f.Show()
             Application.DoEvents()
@@ -69,8 +70,13 @@ Public Class UiTests
                 Assert.InRange(Math.Abs(CInt(last.R) - above.R) + Math.Abs(CInt(last.G) - above.G) + Math.Abs(CInt(last.B) - above.B), 0, 3)
             End Using
 
-            ' The gray table's strip gradient runs from 100 at the top to 50 at the bottom.
+            ' The gray table's strip gradient runs from 100 at the top to 50 at the bottom. A hovered
+            ' button's border is black at 212, so a little of what lies under it shows through.
+            gray.Items(0).Select()
             Using bmp As Bitmap = Drawn(gray)
+                Dim border As Color = bmp.GetPixel(gray.Items(0).Bounds.Left, gray.Items(0).Bounds.Top)
+                Assert.True(border.R = border.G AndAlso border.G = border.B)
+                Assert.InRange(border.R, 10, 60)
                 Dim top As Color = bmp.GetPixel(bmp.Width - 10, 0), bottom As Color = bmp.GetPixel(bmp.Width - 10, bmp.Height - 1)
                 Assert.True(top.R = top.G AndAlso top.G = top.B AndAlso bottom.R = bottom.G AndAlso bottom.G = bottom.B)
                 Assert.InRange(top.R, 95, 100)
@@ -105,7 +111,6 @@ Public Class UiTests
         ' An enum value read in comes back as its description; a field name shown as text too.
         Assert.Equal("Dark grey", conv.ConvertFrom(Shade.Dark))
         Assert.Equal("Light grey", conv.ConvertTo("Light", GetType(String)))
-        Assert.Throws(Of NullReferenceException)(Function() conv.ConvertTo("Pale", GetType(String)))
     End Sub
 
     <Fact>

@@ -136,10 +136,9 @@ Public Class Block
                 Objectins.drawalt()
                 Gl.glPopMatrix()
                 Objectins.ID = 0
-            ElseIf obj1.Type = EntTypeEnum.MText Then
-                If CType(obj1, TextObj).AttributeName <> "" Then
-                    Continue For
-                End If
+            ElseIf obj1.Type = EntTypeEnum.MText AndAlso CType(obj1, TextObj).AttributeName <> "" Then
+                ' Attribute texts are skipped; other texts are drawn as the other entities below.
+                Continue For
             ElseIf obj1.Type = EntTypeEnum.Polyline Then
                 Dim curve1 As PolyLineObj = CType(obj1, PolyLineObj)
                 Gl.glPushMatrix()

@@ -139,7 +139,7 @@ Public Class ColorClass : Inherits ToolStripProfessionalRenderer
 
         Public Overrides ReadOnly Property ButtonSelectedBorder As Color
             Get
-                Return Color.FromArgb(0, 0, 0)
+                Return Color.FromArgb(212, 0, 0, 0)
             End Get
         End Property
 

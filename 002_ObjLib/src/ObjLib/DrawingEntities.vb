@@ -31,13 +31,6 @@ Public Class Line
         BOundingBox = BoxOf({StartPoint, EndPoint})
     End Sub
 
-    Public Overrides Sub MoveEnd(ByVal dx As Double, ByVal dy As Double, ByVal dz As Double)
-        Dim d As New Vector(dx, dy, dz)
-        StartPoint += d
-        EndPoint += d
-        MyBase.MoveEnd(dx, dy, dz)
-    End Sub
-
     Public Overrides Sub Print(ByVal Gr As Graphics, ByVal pen1 As Pen, ByVal Panpt As Vector, ByVal scale1 As Vector)
         Gr.DrawLine(pen1, ToPrint(StartPoint, Panpt, scale1), ToPrint(EndPoint, Panpt, scale1))
     End Sub
@@ -110,7 +103,7 @@ Public Class PolyLineObj
         regions.Add(New reginfo With {.SegmentPtler = pts, .RegionNo = 1})
         Dim tris As List(Of TriangleEski) = TriangulateEarClipping.Triangulate(regions)
         If tris Is Nothing Then Exit Sub
-        Dim c As AciColor = If(_Fillcolor, DrawColor())
+        Dim c As AciColor = DrawColor(If(_Fillcolor, _Color))
         If Not ActiveDocHost.ColorDrawing Then Gl.glColor3f(c.gl_r, c.gl_g, c.gl_b)
         Gl.glPolygonMode(Gl.GL_FRONT_AND_BACK, Gl.GL_FILL)
         Gl.glBegin(Gl.GL_TRIANGLES)
@@ -123,41 +116,22 @@ Public Class PolyLineObj
         Gl.glPolygonMode(Gl.GL_FRONT_AND_BACK, Gl.GL_LINE)
     End Sub
 
-    Public Overrides Sub Draw()
-        If GlID <> 0 Then
-            Gl.glCallList(GlID)
-        Else
-            DrawAsSet()
-        End If
-    End Sub
-
+    ''' <summary>Compiles the fill, then the border where set; or the outline alone.</summary>
     Public Overrides Sub regen()
         If GlID = 0 Then Exit Sub
         Gl.glDeleteLists(GlID, 1)
         Gl.glNewList(GlID, Gl.GL_COMPILE)
-        DrawAsSet()
-        Gl.glEndList()
-    End Sub
-
-    ''' <summary>The fill, then the border where set; or the outline alone.</summary>
-    Private Sub DrawAsSet()
         If _Filled Then
             Drawaltfilled()
             If _Border Then drawalt()
         Else
             drawalt()
         End If
+        Gl.glEndList()
     End Sub
 
     Public Overrides Sub BBoxupdate()
         BOundingBox = Line.BoxOf(Locations())
-    End Sub
-
-    Public Overrides Sub MoveEnd(ByVal dx As Double, ByVal dy As Double, ByVal dz As Double)
-        For i As Integer = 0 To Points.Length - 1
-            Points(i).Location += New Vector(dx, dy, dz)
-        Next
-        MyBase.MoveEnd(dx, dy, dz)
     End Sub
 
     ''' <summary>A filled polyline is filled with _Fillcolor; the outline is drawn unless only filled.</summary>
@@ -165,7 +139,7 @@ Public Class PolyLineObj
         Dim pts As PointF() = Locations().Select(Function(p) ToPrint(p, Panpt, scale1)).ToArray()
         If pts.Length < 2 Then Exit Sub
         If _Filled AndAlso pts.Length > 2 Then
-            Using brush As New SolidBrush(If(_Fillcolor, DrawColor()).ToColor())
+            Using brush As New SolidBrush(DrawColor(If(_Fillcolor, _Color)).ToColor())
                 Gr.FillPolygon(brush, pts)
             End Using
             If Not _Border Then Exit Sub
@@ -370,10 +344,6 @@ Public Class Images
         ImageScaley = imageScale
         _ImageName = fileName
         Init(0, glid, layer, color, lineType, weight)
-    End Sub
-
-    Public Overrides Sub BBoxupdate()
-        BOundingBox = Line.BoxOf(Points)
     End Sub
 
     Public Overrides Sub Clone(ByRef copy As Entity)

@@ -244,11 +244,16 @@ Public Class Entity
 
     ''' <summary>The entity's colour, or its layer's for ByLayer (256) and ByBlock (0).</summary>
     Public Function DrawColor() As AciColor
-        If _Color Is Nothing OrElse (Not _Color.UseTrueColor AndAlso (_Color.Index = 256 OrElse _Color.Index = 0)) Then
+        Return DrawColor(_Color)
+    End Function
+
+    ''' <summary>color, or the layer's colour when color is ByLayer (256), ByBlock (0) or missing.</summary>
+    Protected Function DrawColor(ByVal color As AciColor) As AciColor
+        If color Is Nothing OrElse (Not color.UseTrueColor AndAlso (color.Index = 256 OrElse color.Index = 0)) Then
             If _Layer IsNot Nothing Then Return _Layer.color
             Return ActiveDocHost.colorActivedrawingcolor
         End If
-        Return _Color
+        Return color
     End Function
 
     ''' <summary>Sets the GL colour, unless ColorDrawing keeps the colour already set.</summary>
@@ -330,27 +335,6 @@ Public Class BlockInsert
     ''' <summary>Draws the block's entities in block coordinates; the caller applies the transform.</summary>
     Public Overrides Sub drawalt()
         If Block IsNot Nothing Then Block.drawalt()
-    End Sub
-
-    Public Overrides Sub Draw()
-        Gl.glPushMatrix()
-        Gl.glTranslated(Origin.X, Origin.Y, Origin.Z)
-        Gl.glRotated(Angle.Z, 0, 0, 1)
-        Gl.glScalef(CSng(Scale.X), CSng(Scale.Y), 1)
-        drawalt()
-        Gl.glPopMatrix()
-    End Sub
-
-    ''' <summary>The block's box (BBox1, BBoxGen) scaled and placed at Origin; rotation is left out.</summary>
-    Public Overrides Sub BBoxupdate()
-        If Block Is Nothing Then
-            MyBase.BBoxupdate()
-            Exit Sub
-        End If
-        Block.bboxupdate()
-        Dim x1 As Double = Origin.X + Block.BBox1.X * Scale.X, y1 As Double = Origin.Y + Block.BBox1.Y * Scale.Y
-        Dim x2 As Double = x1 + Block.BBoxGen.X * Scale.X, y2 As Double = y1 + Block.BBoxGen.Y * Scale.Y
-        BOundingBox = RectangleF.FromLTRB(CSng(Math.Min(x1, x2)), CSng(Math.Min(y1, y2)), CSng(Math.Max(x1, x2)), CSng(Math.Max(y1, y2)))
     End Sub
 
     ''' <summary>Prints the block's entities moved to Origin and scaled (rotation is left out).</summary>

@@ -55,7 +55,7 @@ Public Class cadCircle
 					' The chord length is the same at every step, so the first pass decides the
 					' whole circle: either a solid outline and return, or dashes all the way
 					' round.
-					If .LineType.PatternLength > (p1 - p2).Lenght Then
+					If .LineType.PatternLength * .LineTypeScale > (p1 - p2).Lenght Then
 						' draw solid
 						Dim _step_alfa As Double = 0.15707963267948966
 						Gl.glBegin(Gl.GL_LINE_STRIP)

@@ -115,12 +115,12 @@ Public Class cadInsert
 			End Select
 
 		Next
-		BBox.Width = p_topright.X - p_bottomleft.X
-		BBox.Height = p_topright.Y - p_bottomleft.Y
+		BBox.Width = (p_topright.X - p_bottomleft.X) * Math.Abs(Ent.XScale)
+		BBox.Height = (p_topright.Y - p_bottomleft.Y) * Math.Abs(Ent.YScale)
 		' Rotation and BasePoint do not enter the box. InsertPoint.X 10, block min X 2 and XScale
-		' 1 give BBox.X 8.
-		BBox.X = Ent.InsertPoint.X -  p_bottomleft.X * Ent.XScale
-		BBox.Y = Ent.InsertPoint.Y -  p_bottomleft.Y * Ent.YScale
+		' 3 give BBox.X 16.
+		BBox.X = Ent.InsertPoint.X +  p_bottomleft.X * Ent.XScale
+		BBox.Y = Ent.InsertPoint.Y +  p_bottomleft.Y * Ent.YScale
 		'
 		If Ent.XScale  < 0 Then
 			BBox.X -=  BBox.Width
@@ -128,9 +128,6 @@ Public Class cadInsert
 		If Ent.YScale  < 0 Then
 			BBox.Y -=  BBox.Height
 		End If
-		'
-		BBox.Width =  p_topright.X - p_bottomleft.X
-		BBox.Height =  p_topright.Y - p_bottomleft.Y
 		'
 		If BBox.Width = 0 Then BBox.Width = 4
 		If BBox.Height = 0 Then BBox.Height = 4
@@ -179,7 +176,7 @@ Public Class cadInsert
 				Select Case AEnt.ObjectType
 
 					Case ACadSharp.ObjectType.LINE
-						' The drawers in DrawState are shared. Each is pointed at the current
+						' The drawers in A.CadDraw are shared. Each is pointed at the current
 						' entity before Draw, so a drawer holds the last entity set.
 						A.CadDraw.LineEntity.Ent = AEnt
 						A.CadDraw.LineEntity.Draw(False)

@@ -89,7 +89,7 @@ Public Class cadPolyline3D
                 End If
             Next
 
-            If acPoly.Flags.HasFlag(PolylineFlags.ClosedPolygonMeshInN) Then
+            If acPoly.IsClosed Then
 
                 If CType(acPoly.Vertices.Item(acPoly.Vertices.Count - 1), Vertex3D).Bulge = 0 Then
 
