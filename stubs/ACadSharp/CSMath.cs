@@ -26,12 +26,8 @@ namespace CSMath
 
         public static XY operator +(XY a, XY b) { return new XY(a.X + b.X, a.Y + b.Y); }
         public static XY operator -(XY a, XY b) { return new XY(a.X - b.X, a.Y - b.Y); }
-        public static XY operator -(XY a) { return new XY(-a.X, -a.Y); }
         public static XY operator *(XY a, double f) { return new XY(a.X * f, a.Y * f); }
-        public static XY operator *(double f, XY a) { return new XY(a.X * f, a.Y * f); }
         public static XY operator /(XY a, double f) { return new XY(a.X / f, a.Y / f); }
-
-        public override string ToString() { return FormattableString.Invariant($"{X},{Y}"); }
     }
 
     /// <summary>A 3D point or vector (a value: copies are independent).</summary>
@@ -43,23 +39,7 @@ namespace CSMath
 
         public XYZ(double x, double y, double z) { X = x; Y = y; Z = z; }
 
-        public double GetLength() { return Math.Sqrt(X * X + Y * Y + Z * Z); }
-
-        /// <summary>Unit vector in the same direction; a zero vector stays zero.</summary>
-        public XYZ Normalize()
-        {
-            double l = GetLength();
-            return l == 0 ? this : new XYZ(X / l, Y / l, Z / l);
-        }
-
         public static XYZ operator +(XYZ a, XYZ b) { return new XYZ(a.X + b.X, a.Y + b.Y, a.Z + b.Z); }
-        public static XYZ operator -(XYZ a, XYZ b) { return new XYZ(a.X - b.X, a.Y - b.Y, a.Z - b.Z); }
-        public static XYZ operator -(XYZ a) { return new XYZ(-a.X, -a.Y, -a.Z); }
-        public static XYZ operator *(XYZ a, double f) { return new XYZ(a.X * f, a.Y * f, a.Z * f); }
-        public static XYZ operator *(double f, XYZ a) { return new XYZ(a.X * f, a.Y * f, a.Z * f); }
-        public static XYZ operator /(XYZ a, double f) { return new XYZ(a.X / f, a.Y / f, a.Z / f); }
-
-        public override string ToString() { return FormattableString.Invariant($"{X},{Y},{Z}"); }
     }
 
     /// <summary>An axis-aligned 2D box, as returned by Hatch.BoundaryPath.GetBoundingBox.</summary>
@@ -69,7 +49,5 @@ namespace CSMath
         public XY Max { get; set; }
 
         public BoundingBox(XY min, XY max) { Min = min; Max = max; }
-
-        public override string ToString() { return $"({Min}) - ({Max})"; }
     }
 }

@@ -39,7 +39,7 @@ namespace ACadSharp
             if (string.IsNullOrEmpty(name)) name = "0";
             Layer layer;
             if (!LayerTable.TryGetValue(name, out layer))
-                LayerTable[name] = layer = new Layer { Name = name, Color = new Color(7), LineType = GetLineType(null) };
+                LayerTable[name] = layer = new Layer { Color = new Color(7), LineType = GetLineType(null) };
             return layer;
         }
 
@@ -57,7 +57,7 @@ namespace ACadSharp
             name = name ?? "";
             BlockRecord block;
             if (!BlockTable.TryGetValue(name, out block))
-                BlockTable[name] = block = new BlockRecord { Name = name, BlockEntity = new Block { Name = name } };
+                BlockTable[name] = block = new BlockRecord { BlockEntity = new Block() };
             return block;
         }
     }
@@ -87,7 +87,6 @@ namespace ACadSharp
         internal Color(int rgb, short index) { _aci = index; _true = true; _rgb = rgb & 0xFFFFFF; }
 
         internal static Color ByLayer { get { return new Color(256); } }
-        internal static Color ByBlock { get { return new Color(0); } }
 
         public short Index { get { return _aci; } }
         public bool IsTrueColor { get { return _true; } }
@@ -130,8 +129,6 @@ namespace ACadSharp
             };
             return part(5) << 16 | part(3) << 8 | part(1);
         }
-
-        public override string ToString() { return _true ? $"RGB({R},{G},{B})" : $"ACI {_aci}"; }
     }
 
     /// <summary>The kind of an entity, as the callers switch on it.</summary>

@@ -36,7 +36,6 @@ namespace ACadSharp.Entities
     [System.Flags]
     public enum LwPolylineFlags : short
     {
-        None = 0,
         Closed = 1,
     }
 
@@ -62,11 +61,9 @@ namespace ACadSharp.Entities
     [System.Flags]
     public enum PolylineFlags : short
     {
-        None = 0,
         Closed = 1,
         Is3D = 8,
         PolygonMesh = 16,
-        ClosedPolygonMeshInN = 32,
         PolyfaceMesh = 64,
     }
 
@@ -113,12 +110,10 @@ namespace ACadSharp.Entities
         internal string StyleName;
     }
 
-    /// <summary>MTEXT group 71.</summary>
+    /// <summary>MTEXT group 71: 1 to 9, top left to bottom right by rows.</summary>
     public enum AttachmentPointType : short
     {
-        TopLeft = 1, TopCenter = 2, TopRight = 3,
-        MiddleLeft = 4, MiddleCenter = 5, MiddleRight = 6,
-        BottomLeft = 7, BottomCenter = 8, BottomRight = 9,
+        TopLeft = 1,
     }
 
     public class MText : Entity

@@ -9,9 +9,7 @@ namespace ACadSharp.Entities
     /// <summary>HATCH group 76.</summary>
     public enum HatchPatternType
     {
-        UserDefined = 0,
         Predefined = 1,
-        Custom = 2,
     }
 
     public class Hatch : Entity
@@ -22,8 +20,8 @@ namespace ACadSharp.Entities
         public List<BoundaryPath> Paths { get; } = new List<BoundaryPath>();
 
         /// <summary>
-        /// One boundary loop: either a single Polyline edge (IsPolyline) or a chain of line, arc,
-        /// ellipse and spline edges. Edges can be replaced by index.
+        /// One boundary loop: either a single Polyline edge (IsPolyline) or a chain of line and arc
+        /// edges. Edges can be replaced by index.
         /// </summary>
         public class BoundaryPath
         {
@@ -36,8 +34,6 @@ namespace ACadSharp.Entities
                 Polyline = 0,
                 Line = 1,
                 CircularArc = 2,
-                EllipticArc = 3,
-                Spline = 4,
             }
 
             public abstract class Edge
@@ -74,66 +70,13 @@ namespace ACadSharp.Entities
                 }
             }
 
-            /// <summary>An elliptic arc; MajorAxisEndPoint is relative to Center, angles in radians.</summary>
-            public class Ellipse : Edge
-            {
-                public override EdgeType Type { get { return EdgeType.EllipticArc; } }
-                public XY Center { get; set; }
-                public XY MajorAxisEndPoint { get; set; }
-                public double MinorToMajorRatio { get; set; }
-                public double StartAngle { get; set; }
-                public double EndAngle { get; set; }
-                public bool CounterClockWise { get; set; }
-                internal override void Extend(Box box)
-                {
-                    double s = CounterClockWise ? StartAngle : -EndAngle, e = CounterClockWise ? EndAngle : -StartAngle;
-                    while (e <= s) e += 2 * Math.PI;
-                    XY minor = MajorAxisEndPoint.Perpendicular() * MinorToMajorRatio;
-                    for (int k = 0; k <= 64; k++)
-                    {
-                        double a = s + (e - s) * k / 64;
-                        box.Add(Center + MajorAxisEndPoint * Math.Cos(a) + minor * Math.Sin(a));
-                    }
-                }
-            }
-
-            /// <summary>A spline edge; the curve lies within its control points (or fit points when it has none).</summary>
-            public class Spline : Edge
-            {
-                public override EdgeType Type { get { return EdgeType.Spline; } }
-                public List<XY> ControlPoints { get; } = new List<XY>();
-                public List<XY> FitPoints { get; } = new List<XY>();
-                internal override void Extend(Box box)
-                {
-                    foreach (XY p in ControlPoints.Count > 0 ? ControlPoints : FitPoints) box.Add(p);
-                }
-            }
-
-            /// <summary>
-            /// A polyline path. Vertices are values: change one and write it back by index.
-            /// Bulges runs alongside Vertices (0 for a straight segment).
-            /// </summary>
+            /// <summary>A polyline path. Vertices are values: change one and write it back by index.</summary>
             public class Polyline : Edge
             {
                 public override EdgeType Type { get { return EdgeType.Polyline; } }
                 public List<XY> Vertices { get; } = new List<XY>();
-                public List<double> Bulges { get; } = new List<double>();
                 public bool IsClosed { get; set; }
-                internal override void Extend(Box box)
-                {
-                    int n = Vertices.Count;
-                    for (int i = 0; i < n; i++)
-                    {
-                        box.Add(Vertices[i]);
-                        double b = i < Bulges.Count ? Bulges[i] : 0;
-                        if (b == 0 || (i == n - 1 && !IsClosed)) continue;
-                        XY p1 = Vertices[i], p2 = Vertices[(i + 1) % n], d = p2 - p1;
-                        XY c = (p1 + p2) / 2 + d.Perpendicular() * ((1 - b * b) / (4 * b));
-                        double a1 = Math.Atan2(p1.Y - c.Y, p1.X - c.X), a2 = Math.Atan2(p2.Y - c.Y, p2.X - c.X);
-                        double r = (p1 - c).GetLength();
-                        if (b > 0) box.AddArc(c, r, a1, a2); else box.AddArc(c, r, a2, a1);
-                    }
-                }
+                internal override void Extend(Box box) { foreach (XY p in Vertices) box.Add(p); }
             }
 
             /// <summary>The box around all edges (arcs by their swept part); Min above Max when there are none.</summary>

@@ -9,7 +9,6 @@ namespace ACadSharp.Tables
     /// <summary>A LAYER record.</summary>
     public class Layer
     {
-        public string Name { get; set; }
         /// <summary>Group 62 (its sign, which marks a layer off, is dropped) or 420 true colour.</summary>
         public Color Color { get; set; } = new Color(7);
         /// <summary>Group 6, resolved in the LTYPE table; Continuous when unknown.</summary>
@@ -44,7 +43,6 @@ namespace ACadSharp.Tables
     /// <summary>A VPORT record.</summary>
     public class VPort
     {
-        public string Name { get; set; }
         /// <summary>Groups 12/22, the view centre.</summary>
         public XY Center { get; set; }
         /// <summary>Group 40, the view height.</summary>
@@ -54,7 +52,6 @@ namespace ACadSharp.Tables
     /// <summary>A block definition: its BLOCK entity (base point) and the entities up to ENDBLK.</summary>
     public class BlockRecord
     {
-        public string Name { get; set; }
         public Blocks.Block BlockEntity { get; set; }
         public List<Entity> Entities { get; } = new List<Entity>();
     }
@@ -65,7 +62,6 @@ namespace ACadSharp.Blocks
     /// <summary>The BLOCK entity that opens a block definition.</summary>
     public class Block
     {
-        public string Name { get; set; }
         /// <summary>Groups 10/20/30: the point of the block that an insert places at its insert point.</summary>
         public XYZ BasePoint { get; set; }
     }

@@ -22,9 +22,8 @@ namespace ACadSharp.IO
     public delegate void NotificationEventHandler(object sender, NotificationEventArgs e);
 
     /// <summary>
-    /// Reads a drawing saved as ASCII DXF (whatever the file's extension). A binary DWG or binary
-    /// DXF file is refused with NotSupportedException. Notes on what was skipped go to the
-    /// notification handler, which may be null.
+    /// Reads a drawing saved as ASCII DXF (whatever the file's extension). Notes on what was
+    /// skipped go to the notification handler, which may be null.
     /// </summary>
     public class DwgReader : IDisposable
     {
@@ -39,26 +38,11 @@ namespace ACadSharp.IO
 
         public CadDocument Read()
         {
-            byte[] bytes = File.ReadAllBytes(_fileName);
-            string head = Encoding.ASCII.GetString(bytes, 0, Math.Min(bytes.Length, 22));
-            if (head.StartsWith("AC10", StringComparison.Ordinal))
-                throw new NotSupportedException($"{_fileName}: a binary DWG file; this stand-in reads drawings saved as ASCII DXF only.");
-            if (head.StartsWith("AutoCAD Binary DXF", StringComparison.Ordinal))
-                throw new NotSupportedException($"{_fileName}: a binary DXF file; this stand-in reads ASCII DXF only.");
-            string text;
-            try { text = new UTF8Encoding(false, true).GetString(bytes); }
-            catch (DecoderFallbackException) { text = Ansi().GetString(bytes); }
+            string text = File.ReadAllText(_fileName);
             return new DxfTextParser(text, _fileName, m => _notification?.Invoke(this, new NotificationEventArgs(m))).Parse();
         }
 
         public void Dispose() { }
-
-        /// <summary>Drawings older than DXF 2007 are written in a Windows code page, most often 1252.</summary>
-        private static Encoding Ansi()
-        {
-            try { return Encoding.GetEncoding(1252); }
-            catch (Exception) { return Encoding.GetEncoding(28591); }
-        }
     }
 
     /// <summary>Turns DXF text into a CadDocument. Unknown sections, tables, entities and group codes are skipped.</summary>
@@ -219,7 +203,7 @@ namespace ACadSharp.IO
                         _doc.GetTextStyle(S(g, 2));
                         break;
                     case "VPORT":
-                        _doc.VPorts.Add(new VPort { Name = S(g, 2), Center = new XY(D(g, 12), D(g, 22)), ViewHeight = D(g, 40) });
+                        _doc.VPorts.Add(new VPort { Center = new XY(D(g, 12), D(g, 22)), ViewHeight = D(g, 40) });
                         break;
                 }
                 p = end;
@@ -494,7 +478,7 @@ namespace ACadSharp.IO
                 for (int k = 0; k < n && _at < _stop; k++)
                 {
                     pl.Vertices.Add(TakeXY(10));
-                    pl.Bulges.Add(Take(42)); // present when group 72 (has bulge) is set
+                    Take(42); // a bulge, present when group 72 (has bulge) is set
                 }
                 path.Edges.Add(pl);
             }
@@ -516,16 +500,6 @@ namespace ACadSharp.IO
                                 CounterClockWise = Take(73) != 0,
                             });
                             break;
-                        case 3:
-                            path.Edges.Add(new Hatch.BoundaryPath.Ellipse
-                            {
-                                Center = TakeXY(10), MajorAxisEndPoint = TakeXY(11), MinorToMajorRatio = Take(40),
-                                StartAngle = Rad(Take(50)), EndAngle = Rad(Take(51)), CounterClockWise = Take(73) != 0,
-                            });
-                            break;
-                        case 4:
-                            path.Edges.Add(ReadSplineEdge());
-                            break;
                         default:
                             _notify($"HATCH: boundary edge type {type} not understood; the rest of the path is skipped");
                             while (_at < _stop && !At(97) && !At(92) && !At(75)) _at++;
@@ -538,30 +512,6 @@ namespace ACadSharp.IO
             int sources = (int)Take(97);
             for (int k = 0; k < sources && At(330); k++) _at++;
             return path;
-        }
-
-        private Hatch.BoundaryPath.Spline ReadSplineEdge()
-        {
-            var spline = new Hatch.BoundaryPath.Spline();
-            Take(94); Take(73); Take(74);
-            int knots = (int)Take(95), controls = (int)Take(96);
-            for (int k = 0; k < knots && At(40); k++) _at++;
-            for (int k = 0; k < controls && At(10); k++)
-            {
-                spline.ControlPoints.Add(TakeXY(10));
-                Take(42);
-            }
-            // Fit data (97, then 11/21 points and 12/22, 13/23 tangents) is told apart from the
-            // path's own 97 (source objects, then 330 handles, the next path's 92 or the 75 after
-            // the last path) by what follows it: fit points, the next edge's 72, or the path's 97.
-            int next = _at + 1 < _stop ? _code[_at + 1] : -1;
-            if (At(97) && (next == 11 || next == 72 || next == 97))
-            {
-                int fits = (int)Take(97);
-                for (int k = 0; k < fits && At(11); k++) spline.FitPoints.Add(TakeXY(11));
-                TakeXY(12); TakeXY(13);
-            }
-            return spline;
         }
 
         // ---- names to objects, once everything is read ----
