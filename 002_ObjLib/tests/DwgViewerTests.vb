@@ -218,6 +218,15 @@ Public Class DwgViewerTests
         Assert.Equal({30.0, 10.0}, {Math.Round(pts(0)(0), 3), Math.Round(pts(0)(1), 3)})
         Assert.Equal({30.0, 30.0}, {Math.Round(pts.Last()(0), 3), Math.Round(pts.Last()(1), 3)})
 
+        ' Widths: each segment is its start vertex's StartWidth wide there and its EndWidth wide at
+        ' the next vertex: 2 to 4, then a taper from 2 to a point.
+        DwgShowClass.open_file_name(Drawing(0, "LWPOLYLINE", 8, "0", 90, 3, 70, 0, 10, 0, 20, 0, 40, 2, 41, 4,
+            10, 10, 20, 0, 40, 2, 41, 0, 10, 20, 20, 0))
+        Gl.Reset()
+        Wrapper(Of cadLwPolyline)().Draw(False)
+        Dim quads = Gl.Primitives.Where(Function(p) p.Mode = Gl.GL_POLYGON).Select(Function(p) p.Vertices.Select(Function(v) v(1)).ToArray()).ToList()
+        Assert.Equal({New Double() {-1, -2, 2, 1}, New Double() {-1, 0, 0, 1}}, quads)
+
         ' A closed 3D polyline (flag 1 with 8): its four corners, then the first again.
         DwgShowClass.open_file_name(Drawing(0, "POLYLINE", 8, "0", 66, 1, 70, 9, 0, "VERTEX", 8, "0", 10, 0, 20, 0, 70, 32,
             0, "VERTEX", 8, "0", 10, 9, 20, 0, 70, 32, 0, "VERTEX", 8, "0", 10, 9, 20, 9, 70, 32, 0, "VERTEX", 8, "0", 10, 0, 20, 9, 70, 32, 0, "SEQEND"))
@@ -231,14 +240,15 @@ Public Class DwgViewerTests
     <Fact>
     Public Sub DashPatternRepeatsAlongTheLineAndEndsSolid()
         ' Lines on WALLS are DASHED: a dash of 4, a gap of 2. Four patterns fit in 25; the rest is
-        ' drawn solid from the last gap's end. A line shorter than one pattern emits nothing.
+        ' drawn solid from the last gap's end. A line shorter than one pattern is drawn solid.
         DwgShowClass.open_file_name(Drawing(0, "LINE", 8, "WALLS", 10, 0, 20, 0, 11, 25, 21, 0,
             0, "LINE", 8, "WALLS", 10, 0, 20, 5, 11, 5, 21, 5, 0, "CIRCLE", 8, "WALLS", 48, 2, 10, 0, 20, 0, 40, 40))
         Gl.Reset()
         DwgShowClass.EntList(0).Draw(False)
         DwgShowClass.EntList(1).Draw(False)
-        Dim xs = Gl.Primitives.Single().Vertices.Select(Function(v) v(0)).ToArray()
+        Dim xs = Gl.Primitives(0).Vertices.Select(Function(v) v(0)).ToArray()
         Assert.Equal({0.0, 4, 6, 10, 12, 16, 18, 22, 24, 25}, xs)
+        Assert.Equal({New Double() {0, 5, 0}, New Double() {5, 5, 0}}, Gl.Primitives(1).Vertices)
 
         ' A circle whose chords (9.65) are shorter than its pattern scaled by 2 (12) is drawn solid.
         Gl.Reset()
@@ -266,6 +276,20 @@ Public Class DwgViewerTests
         ' Each triangle is sent twice, the second time reversed: 4 triangles, 24 vertices.
         Assert.Equal(24, v.Count)
         Assert.Equal(300.0, TriangleArea(v), 6)
+
+        ' Arc edges of radius 10: counter-clockwise from 270 to 90 degrees runs through zero (the
+        ' right half disc); a clockwise one (73 = 0) from 0 to 180 is stored mirrored and runs
+        ' below its centre (the lower half disc).
+        DwgShowClass.open_file_name(Drawing(0, "HATCH", 8, "0", 2, "SOLID", 70, 1, 91, 2,
+            92, 1, 93, 2, 72, 1, 10, 0, 20, 10, 11, 0, 21, -10, 72, 2, 10, 0, 20, 0, 40, 10, 50, 270, 51, 90, 73, 1, 97, 0,
+            92, 1, 93, 2, 72, 2, 10, 0, 20, 0, 40, 10, 50, 0, 51, 180, 73, 0, 72, 1, 10, -10, 20, 0, 11, 10, 21, 0, 97, 0,
+            75, 1, 76, 1, 98, 0))
+        Gl.Reset()
+        Wrapper(Of cadHatch)().drawalt()
+        Assert.Equal(2, Gl.Primitives.Count)
+        Assert.All(Gl.Primitives(0).Vertices, Sub(p) Assert.True(p(0) > -0.000001))
+        Assert.All(Gl.Primitives(1).Vertices, Sub(p) Assert.True(p(1) < 0.000001))
+        Assert.All(Gl.Primitives, Sub(p) Assert.InRange(TriangleArea(p.Vertices), 150, 157.1))
 
         ' A solid's corners run 1, 2, 4, 3 round its outline: the 20 x 10 one fills its whole area.
         DwgShowClass.open_file_name(Drawing(0, "SOLID", 8, "0", 10, 0, 20, 0, 11, 20, 21, 0, 12, 0, 22, 10, 13, 20, 23, 10))

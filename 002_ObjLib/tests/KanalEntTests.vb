@@ -149,6 +149,12 @@ Public Class KanalEntTests
         Assert.All(Gl.Primitives, Sub(p) Assert.Equal({0F, 1, 0, 1}, p.Color))
         Assert.Equal(2, Gl.Primitives.First(Function(p) p.Mode = Gl.GL_LINES).LineWidth)
 
+        ' A true colour is drawn as it is.
+        k._Color = New AciColor(0.5F, 0.25F, 1.0F)
+        Gl.Reset()
+        k.Draw()
+        Assert.All(Gl.Primitives, Sub(p) Assert.Equal({0.5F, 0.25F, 1, 1}, p.Color))
+
         ' ColorDrawing keeps the colour the caller set.
         ActiveDocHost.ColorDrawing = True
         Gl.Reset()
@@ -195,18 +201,28 @@ Public Class KanalEntTests
         k = Place(layer, True, Kablo(1, 72), Kablo(1, 72))
         k.Draw()
         Assert.Equal(New Vector(50, 70, 0), k.KanalBoyut)
+
+        ' Large cables of 10 in the second group step as in the first: centres 15 and 45, right
+        ' end 60.
+        k = Place(layer, True, Kablo(0, 100), Kablo(0, 100))
+        Gl.Reset()
+        k.Draw()
+        c = Circles(2)
+        AssertAt(1020, 2015, c(0)) : AssertAt(1050, 2015, c(1))
+        Assert.Equal(60, k.KanalBoyut.X)
     End Sub
 
     <Fact>
     Public Sub Layout_StackedPutsSecondGroupOnItsOwnRow()
         Dim layer = NewDoc()
         ' Stacked: the second row's baseline is 10 + 5 + 10 + 5 + 10 = 40, and the width is the
-        ' first row's, 57, rounded to 60; centred with (60 - 50) / 2 - 7 < 0, so from x = 0.
+        ' first row's, 57, rounded to 60; centred with (60 - 50) / 2 - 7 < 0, so from x = 0. The
+        ' second row starts 7 in, as the first does: centres 10 and 30.
         Dim k = Place(layer, False, Kablo(1, 50), Kablo(1, 50), Kablo(1, 50), Kablo(0, 60), Kablo(0, 60))
         k.Draw()
         Dim c = Circles(5)
         Assert.All(c.Take(3), Sub(v) Assert.Equal(2012.5, v(1), 6))
-        Assert.All(c.Skip(3), Sub(v) Assert.Equal(2043, v(1), 6))
+        AssertAt(1013, 2043, c(3)) : AssertAt(1033, 2043, c(4))
         Assert.Equal(New Vector(60, 80, 0), k.KanalBoyut)
         AssertAt(1000, 2000, Gl.Primitives.First(Function(p) p.Mode = Gl.GL_LINES).Vertices(0))
     End Sub
@@ -249,5 +265,14 @@ Public Class KanalEntTests
         ' A fill's list fills it in the trench's ByLayer colour: the layer's red.
         Gl.glCallList(polys.First(Function(p) p._Filled).GlID)
         Assert.Equal({1.0F, 0, 0, 1}, Gl.Primitives.Single(Function(p) p.Mode = Gl.GL_TRIANGLES).Color)
+
+        ' A trench with no cables yet is still drawn, 40 wide and centred (from -20 to 20), and
+        ' explodes.
+        Dim empty = Place(layer, False)
+        Gl.Reset()
+        empty.Draw()
+        AssertAt(1020, 2000, Gl.Primitives.First(Function(p) p.Mode = Gl.GL_LINES).Vertices(1))
+        empty.Explode()
+        Assert.True(Held(layer).Count > ents.Count + 1)
     End Sub
 End Class

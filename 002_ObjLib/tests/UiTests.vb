@@ -102,9 +102,9 @@ Public Class UiTests
     <Fact>
     Public Sub EnumDescriptionTypeConverter_FallsBackForValuesWithoutDescriptionAndUnknownText()
         Dim conv As TypeConverter = TypeDescriptor.GetProperties(GetType(ShadeHolder))("Kind").Converter
-        ' No description: the field name; not a single field: empty text.
+        ' No description: the field name; not a single field: its number.
         Assert.Equal("Plain", conv.ConvertToString(Shade.Plain))
-        Assert.Equal("", conv.ConvertToString(CType(9, Shade)))
+        Assert.Equal("9", conv.ConvertToString(CType(9, Shade)))
         ' Text: a field name is read as well as a description; unknown text comes back unchanged.
         Assert.Equal(Shade.Plain, conv.ConvertFromString("Plain"))
         Assert.Equal("Pale", conv.ConvertFromString("Pale"))

@@ -52,9 +52,12 @@ Module CadDraw
             End Select
         End If
         Dim patternLength As Double = ltype.PatternLength * typeScale
-        ' A line shorter than one full pattern emits no vertices.
+        ' A line shorter than one full pattern is drawn solid.
         If totalLength < patternLength Then
-            totalLength = patternLength
+            Gl.glBegin(Gl.GL_LINES)
+            Gl.glVertex2f(CSng(startPt.X), CSng(startPt.Y))
+            Gl.glVertex2f(CSng(endPt.X), CSng(endPt.Y))
+            Gl.glEnd()
             Exit Sub
         End If
 
@@ -348,18 +351,17 @@ Public Class cadLwPolyline : Inherits cadEntity 'acadline class'
                             Dim pStart2 As CSMath.XY = vertex.Location
                             Dim pEnd1 As CSMath.XY = vertex_suc.Location
                             Dim pEnd2 As CSMath.XY = vertex_suc.Location
-                            ' The start edge is widened only when both widths of this vertex are
-                            ' nonzero. The end edge uses the next vertex's EndWidth when either of
-                            ' its widths is nonzero. A width of 2 puts the corners 1 unit on each
-                            ' side.
-                            If vertex.StartWidth <> 0 And vertex.EndWidth <> 0 Then
+                            ' The segment is StartWidth wide at this vertex and EndWidth wide at
+                            ' the next; a zero width leaves that edge a point. A width of 2 puts
+                            ' the corners 1 unit on each side.
+                            If vertex.StartWidth <> 0 Then
                                 pStart1 = vertex.Location - perpendicular * vertex.StartWidth / 2
                                 pStart2 = vertex.Location + perpendicular * vertex.StartWidth / 2
                             End If
 
-                            If vertex_suc.StartWidth <> 0 Or vertex_suc.EndWidth <> 0 Then
-                                pEnd1 = vertex_suc.Location - perpendicular * vertex_suc.EndWidth / 2
-                                pEnd2 = vertex_suc.Location + perpendicular * vertex_suc.EndWidth / 2
+                            If vertex.EndWidth <> 0 Then
+                                pEnd1 = vertex_suc.Location - perpendicular * vertex.EndWidth / 2
+                                pEnd2 = vertex_suc.Location + perpendicular * vertex.EndWidth / 2
                             End If
 
                             ' glBegin/glEnd cannot nest and glPolygonMode is not allowed inside

@@ -31,9 +31,9 @@ Public Class DwgShowClass
         If FileDiag.FileName <> s49 Then
             open_file_name(FileDiag.FileName)
         End If
-        ' The shift uses m, the first viewport centre from the last open, even when the dialog was
-        ' cancelled.
-        If MoveDwgToZeroMoveDwgToZero = True Then
+        ' The shift uses m, the first viewport centre of the drawing just opened; a cancelled
+        ' dialog moves nothing.
+        If MoveDwgToZeroMoveDwgToZero = True AndAlso FileDiag.FileName <> s49 Then
             ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(m.X, m.Y, 0.0#)
             MoveEntities(-m.X, -m.Y)
             ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(0, 0, 0)

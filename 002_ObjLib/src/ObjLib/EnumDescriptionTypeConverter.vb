@@ -74,11 +74,11 @@ Public Class EnumDescriptionTypeConverter : Inherits System.ComponentModel.EnumC
         'Get the type of the description property, we want the description enumeration attribute
         Try
             ' Values that are not a single named field, such as combined flags or undefined
-            ' numbers, find no field; the exception is caught and an empty string is returned.
+            ' numbers, find no field; the exception is caught and the value's own text returned.
             Dim attributes As DescriptionAttribute() = DirectCast(value.GetType().GetField(value.ToString()).GetCustomAttributes(GetType(DescriptionAttribute), False), DescriptionAttribute())
             Return If((attributes.Length > 0), attributes(0).Description, value.ToString())
         Catch ex As Exception
-            Return ""
+            Return value.ToString()
         End Try
 
     End Function

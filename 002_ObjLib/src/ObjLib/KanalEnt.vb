@@ -145,20 +145,18 @@ Public Class KanalEnt
 
         If Not ColorDrawing Then
             Gl.glColor3f(colorActivedrawingcolor.gl_r, colorActivedrawingcolor.gl_g, colorActivedrawingcolor.gl_b)
-            If _Color.UseTrueColor = False Then
-                If Me._Color.UseTrueColor Then
-                    Gl.glColor3f(Me.Color.gl_r, Me.Color.gl_g, Me.Color.gl_b)
+            If Me._Color.UseTrueColor Then
+                Gl.glColor3f(Me.Color.gl_r, Me.Color.gl_g, Me.Color.gl_b)
+            Else
+                ' ACI index 256 (by layer) and 0 (by block) both take the layer colour.
+                If Me._Color.Index = 256 Then
+                    Gl.glColor3f(Me._Layer.color.gl_r, Me._Layer.color.gl_g, Me._Layer.color.gl_b)
+                ElseIf Me._Color.Index = 0 Then
+                    Gl.glColor3f(Me._Layer.color.gl_r, Me._Layer.color.gl_g, Me._Layer.color.gl_b)
                 Else
-                    ' ACI index 256 (by layer) and 0 (by block) both take the layer colour.
-                    If Me._Color.Index = 256 Then
-                        Gl.glColor3f(Me._Layer.color.gl_r, Me._Layer.color.gl_g, Me._Layer.color.gl_b)
-                    ElseIf Me._Color.Index = 0 Then
-                        Gl.glColor3f(Me._Layer.color.gl_r, Me._Layer.color.gl_g, Me._Layer.color.gl_b)
-                    Else
-                        Gl.glColor3f(Me.Color.gl_r, Me.Color.gl_g, Me.Color.gl_b)
-                    End If
-
+                    Gl.glColor3f(Me.Color.gl_r, Me.Color.gl_g, Me.Color.gl_b)
                 End If
+
             End If
             ColorDrawing = False
         End If
@@ -347,7 +345,7 @@ Public Class KanalEnt
                 End If
                 If kablocapi <= 7 Then
                     If cx = 0 Then
-                        If Not (basX2 = 0 And ortaX <> 0) Then
+                        If Not (basX2 = 0 And ortaX_22 <> 0) Then
                             cx += (7 + kablocapi / 2)
                         End If
                         If basX2 = 0 Then basX2 = cx - kablocapi / 2
@@ -369,7 +367,12 @@ Public Class KanalEnt
                         If basX2 = 0 Then basX2 = cx - kablocapi / 2
                     End If
                 Else
-                    cx += kablocapi + kablocapi / 2
+                    If cx = 0 Then
+                        cx += kablocapi + kablocapi / 2
+                    Else
+                        cx += kablocapi / 2
+                    End If
+                    If basX2 = 0 Then basX2 = cx - kablocapi / 2
                 End If
 
                 kabloolustur(cx, cy, tumhatasp, kablocapi, False, tumhataVar)
@@ -628,23 +631,27 @@ Public Class KanalEnt
         Line(New Vector(r1_2.X + 4.9, 10 + yandakikablolarinyukseklik + 10 + 5 + 20 - 10), New Vector(r1_2.X + 17, 10 + yandakikablolarinyukseklik + 10 + 5 + 20 - 10))
         Drawstring(New Vector(r1_2.X + 13 + 6, 10 + yandakikablolarinyukseklik + 10 + 5 + 20 - 10 - 2), My_Language.aMK, 5)
 
-        ' Needs at least one drawn cable, because Item(0) throws on an empty list. The first and
-        ' last placed cables give the gaps between the trench walls and those cables' edges.
-        Dim Vw As Vector = kokpoints.Item(0)
-        Dim Vz As Vector = kokpoints.Item(kokpoints.Count - 1)
-        Line(New Vector(Vw.X - Vw.Z, -3), New Vector(r1_1.X, -3))
-        Line(New Vector(Vz.X + Vz.Z, -3), New Vector(r1_2.X, -3))
-        Drawstring(New Vector(((Vw.X - Vw.Z) + r1_1.X) / 2 - 1, -7), Math.Round(Abs((Vw.X - Vw.Z) - r1_1.X), 1), 3)
+        ' With no drawn cable there are no gaps to measure. Otherwise the first and last placed
+        ' cables give the gaps between the trench walls and those cables' edges.
+        Dim Vw, Vz As Vector
+        Dim vm, vm2 As Double
+        If kokpoints.Count > 0 Then
+            Vw = kokpoints.Item(0)
+            Vz = kokpoints.Item(kokpoints.Count - 1)
+            Line(New Vector(Vw.X - Vw.Z, -3), New Vector(r1_1.X, -3))
+            Line(New Vector(Vz.X + Vz.Z, -3), New Vector(r1_2.X, -3))
+            Drawstring(New Vector(((Vw.X - Vw.Z) + r1_1.X) / 2 - 1, -7), Math.Round(Abs((Vw.X - Vw.Z) - r1_1.X), 1), 3)
 
-        Dim vm As Double = Vw.X - Vw.Z
-        Dim vm2 As Double = r1_1.X
-        arrow(New Vector(vm, -3), New Vector(vm - 0.5, -3 + 0.3), New Vector(vm - 0.5, -3 - 0.3))
-        arrow(New Vector(vm2, -3), New Vector(vm2 + 0.5, -3 - 0.3), New Vector(vm2 + 0.5, -3 + 0.3))
-        vm = Vz.X + Vz.Z
-        vm2 = r1_2.X
-        arrow(New Vector(vm, -3), New Vector(vm + 0.5, -3 - 0.3), New Vector(vm + 0.5, -3 + 0.3))
-        arrow(New Vector(vm2, -3), New Vector(vm2 - 0.5, -3 + 0.3), New Vector(vm2 - 0.5, -3 - 0.3))
-        Drawstring(New Vector(((Vz.X + Vz.Z) + r1_2.X) / 2 - 1, -7), Math.Round(Abs((Vz.X + Vz.Z) - r1_2.X), 1), 3)
+            vm = Vw.X - Vw.Z
+            vm2 = r1_1.X
+            arrow(New Vector(vm, -3), New Vector(vm - 0.5, -3 + 0.3), New Vector(vm - 0.5, -3 - 0.3))
+            arrow(New Vector(vm2, -3), New Vector(vm2 + 0.5, -3 - 0.3), New Vector(vm2 + 0.5, -3 + 0.3))
+            vm = Vz.X + Vz.Z
+            vm2 = r1_2.X
+            arrow(New Vector(vm, -3), New Vector(vm + 0.5, -3 - 0.3), New Vector(vm + 0.5, -3 + 0.3))
+            arrow(New Vector(vm2, -3), New Vector(vm2 - 0.5, -3 + 0.3), New Vector(vm2 - 0.5, -3 - 0.3))
+            Drawstring(New Vector(((Vz.X + Vz.Z) + r1_2.X) / 2 - 1, -7), Math.Round(Abs((Vz.X + Vz.Z) - r1_2.X), 1), 3)
+        End If
 
         ' A band of height 5, centred 10 above the tallest cable top, drawn as two filled quads
         ' with a gap of 4 at the middle.
@@ -1030,8 +1037,11 @@ Public Class KanalEnt
     ''' </summary>
     Public Sub Explode()
         explodeMode = True
-        Me.drawalt()
-        explodeMode = False
+        Try
+            Me.drawalt()
+        Finally
+            explodeMode = False
+        End Try
     End Sub
 End Class
 

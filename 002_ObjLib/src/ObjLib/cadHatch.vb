@@ -136,9 +136,14 @@ Public Class cadHatch
 							Case Hatch.BoundaryPath.EdgeType.CircularArc
 								Dim edgea As Hatch.BoundaryPath.Arc = Path.Edges(i)
 								' Arcs are sampled every 0.1 rad. EndAngle itself is added only
-								' when it falls on a step.
-								For al As Double = edgea.StartAngle To edgea.EndAngle Step 0.1
-									verts1.Add(New Vector(edgea.Center.X + edgea.Radius * Math.Cos(al), edgea.Center.Y + edgea.Radius * Math.Sin(al), 0))
+								' when it falls on a step. An EndAngle below StartAngle is reached
+								' through zero. A clockwise arc's angles are stored mirrored, so it
+								' runs from -StartAngle down to -EndAngle.
+								Dim endAngle As Double = edgea.EndAngle
+								If endAngle < edgea.StartAngle Then endAngle += 2 * Math.PI
+								Dim sense As Integer = If(edgea.CounterClockWise, 1, -1)
+								For al As Double = edgea.StartAngle To endAngle Step 0.1
+									verts1.Add(New Vector(edgea.Center.X + edgea.Radius * Math.Cos(sense * al), edgea.Center.Y + edgea.Radius * Math.Sin(sense * al), 0))
 								Next
 						End Select
 

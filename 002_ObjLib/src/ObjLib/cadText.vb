@@ -108,6 +108,7 @@ Public Class cadText
                         If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
                             .TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
+                            If txtStyle Is Nothing Then txtStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
                             .TextStyle = txtStyle
                         End If
                     End If
