@@ -104,15 +104,22 @@ namespace DxfLib
             // FileMode.Create truncates an existing file.
             StreamWriter writer = new StreamWriter(File.Open(FileName, FileMode.Create));
             // Sections are written in the order DXF requires: header, classes, tables, blocks,
-            // entities, objects, then the end-of-file marker.
-            DxfSaveHeader(writer);
-            dxfsaveClasses(writer);
-            dxfsaveTables(writer);
-            dxfsaveBlocks(writer);
-            dxfsaveEntities(writer);
-            SaveObjects(writer);
-            dxfEof(writer);
-            writer.Close();
+            // entities, objects, then the end-of-file marker. The file is closed even when a
+            // section fails.
+            try
+            {
+                DxfSaveHeader(writer);
+                dxfsaveClasses(writer);
+                dxfsaveTables(writer);
+                dxfsaveBlocks(writer);
+                dxfsaveEntities(writer);
+                SaveObjects(writer);
+                dxfEof(writer);
+            }
+            finally
+            {
+                writer.Close();
+            }
         }
 
         /// <summary>
