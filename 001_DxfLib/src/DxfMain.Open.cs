@@ -9,7 +9,6 @@ using System.Runtime.InteropServices;
 using System.Text;
 using System.Windows.Forms;
 using App.Text;
-using Hashing;
 using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic;
 

@@ -1,7 +1,6 @@
 namespace DxfLib
 {
     using App.Text;
-    using Hashing;
     using Microsoft.VisualBasic;
     using Microsoft.VisualBasic.CompilerServices;
     using ObjLib;

@@ -21,11 +21,3 @@ namespace DxfLib
     }
 }
 
-// DxfMain.2.cs and DxfSave2007.4.cs import this namespace and use nothing from it; a namespace
-// exists only while it holds a type.
-namespace Hashing
-{
-    internal static class HashingNamespace
-    {
-    }
-}
