@@ -67,48 +67,48 @@ namespace DxfLib
                     DxfState.Converter = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(ActiveDocHost.ActiveMainform1, null, StringTable.Text12(), new object[0], null, null, null));
                 }
 
-                pendingObject = RuntimeHelpers.GetObjectValue(myMainForm1);
-                currentObject = RuntimeHelpers.GetObjectValue(MyActivedoc1);
+                mainForm = RuntimeHelpers.GetObjectValue(myMainForm1);
+                activeDoc = RuntimeHelpers.GetObjectValue(MyActivedoc1);
                 // A document with no line types is seeded with three fixed ones, ids 1 to 3. These
                 // names are later looked up as the default line type for new layers and as the
                 // image border type. The counter set to 3 matches the highest id given.
-                if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text14(), new object[0], null, null, null), 0, false))
+                if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text14(), new object[0], null, null, null), 0, false))
                 {
-                    NewLateBinding.LateCall(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text15(), new object[0], null, null, null, true);
+                    NewLateBinding.LateCall(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text15(), new object[0], null, null, null, true);
 
                     CizgiTipi lineType = new CizgiTipi();
                     lineType.name = StringTable.Text16();
                     lineType.id = 1;
-                    NewLateBinding.LateCall(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text16() }, null, null, null, true);
+                    NewLateBinding.LateCall(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text16() }, null, null, null, true);
 
                     lineType = new CizgiTipi();
                     lineType.name = StringTable.Text18();
                     lineType.id = 2;
-                    NewLateBinding.LateCall(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text18() }, null, null, null, true);
+                    NewLateBinding.LateCall(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text18() }, null, null, null, true);
 
                     lineType = new CizgiTipi();
                     lineType.name = StringTable.Text19();
                     lineType.id = 3;
-                    NewLateBinding.LateCall(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text19() }, null, null, null, true);
+                    NewLateBinding.LateCall(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text17(), new object[] { lineType, StringTable.Text19() }, null, null, null, true);
 
-                    NewLateBinding.LateSet(currentObject, null, StringTable.Text20(), new object[] { 3 }, null, null);
+                    NewLateBinding.LateSet(activeDoc, null, StringTable.Text20(), new object[] { 3 }, null, null);
                     // The entity total starts at zero only for a freshly seeded document.
                     // Otherwise it continues from its current value, and that value is returned
                     // through ToplamEnt.
-                    groupCodeDepth = 0;
+                    entityCount = 0;
                 }
 
                 // ACI colour 256 means ByLayer in the DXF colour model.
                 currentColor = new AciColor((short)256);
-                currentEntityState = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[] { 1 }, null, null, null));
-                pendingHandle = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null));
-                cachedValue = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null));
-                defaultObject = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text23(), new object[] { StringTable.Text24() }, null, null, null));
+                defaultLineType = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[] { 1 }, null, null, null));
+                documentLayers = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null));
+                documentLineTypes = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null));
+                defaultLayer = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text23(), new object[] { StringTable.Text24() }, null, null, null));
                 bool LayerChanged = false;
-                isReadingEntities = false;
+                isExternalReference = false;
                 // These collections are captured before parsing so they can be put back on the
                 // document after an external-reference load.
-                var block = (Collection)NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text25(), new object[0], null, null, null);
+                var blocks = (Collection)NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text25(), new object[0], null, null, null);
                 var objectCollection = (Collection)NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text26(), new object[0], null, null, null);
                 var lineTypes = (Collection)NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text13(), new object[0], null, null, null);
                 var dimStyle = (Dictionary<string, DimensionStyle>)NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text27(), new object[0], null, null, null);
@@ -120,11 +120,11 @@ namespace DxfLib
                     // The last 18 characters are cut off to get the real path, and the parsed
                     // entities are collected into a list instead of staying only in the drawing.
                     FileName = Strings.Left(FileName, checked(FileName.Length - 18));
-                    isReadingEntities = true;
+                    isExternalReference = true;
                     entities = new List<Entity>();
                 }
 
-                lastObject = RuntimeHelpers.GetObjectValue(ToolStripKoordinat1);
+                progressBar = RuntimeHelpers.GetObjectValue(ToolStripKoordinat1);
                 var fileInfo = new FileInfo(FileName);
                 FileStream inStream = null;
                 try
@@ -149,12 +149,12 @@ namespace DxfLib
                         // The line count is the progress bar's scale. The maximum is the count
                         // plus 2 and the step is a tenth of the count, so a 5000-line file gives a
                         // maximum of 5002 and a step of 500.
-                        handleIncrement = Enumerable.Count(File.ReadAllLines(FileName));
-                        NewLateBinding.LateSet(lastObject, null, StringTable.Text32(), new object[] { handleIncrement + 2L }, null, null);
-                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { 0 }, null, null);
-                        NewLateBinding.LateSet(lastObject, null, StringTable.Text34(), new object[] { handleIncrement / 10.0 }, null, null);
-                        NewLateBinding.LateSet(lastObject, null, StringTable.Text35(), new object[] { ProgressBarStyle.Continuous }, null, null);
-                        currentHandle = 0L;
+                        lineCount = Enumerable.Count(File.ReadAllLines(FileName));
+                        NewLateBinding.LateSet(progressBar, null, StringTable.Text32(), new object[] { lineCount + 2L }, null, null);
+                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { 0 }, null, null);
+                        NewLateBinding.LateSet(progressBar, null, StringTable.Text34(), new object[] { lineCount / 10.0 }, null, null);
+                        NewLateBinding.LateSet(progressBar, null, StringTable.Text35(), new object[] { ProgressBarStyle.Continuous }, null, null);
+                        lineNumber = 0L;
                         reader = new StreamReader(inStream, encoding);
                         readRecord();
                         while (lastValue != null)
@@ -168,7 +168,7 @@ namespace DxfLib
 
                             // Reading stops once the record position reaches the line count, even
                             // when no end-of-file marker has been seen.
-                            if (currentHandle == handleIncrement)
+                            if (lineNumber == lineCount)
                             {
                                 break;
                             }
@@ -182,33 +182,33 @@ namespace DxfLib
                                     readHeader();
                                     // Progress only moves forward and never goes past the bar's
                                     // maximum.
-                                    if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                                    if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                                     {
-                                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                                     }
                                 }
                                 else if (Operators.CompareString(text, StringTable.Text39(), false) == 0)
                                 {
                                     readClasses();
-                                    if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                                    if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                                     {
-                                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                                     }
                                 }
                                 else if (Operators.CompareString(text, StringTable.Text40(), false) == 0)
                                 {
                                     readTables();
-                                    if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                                    if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                                     {
-                                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                                     }
                                 }
                                 else if (Operators.CompareString(text, StringTable.Text41(), false) == 0)
                                 {
                                     ReadBlocks();
-                                    if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                                    if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                                     {
-                                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                                     }
                                 }
                                 else if (Operators.CompareString(text, StringTable.Text42(), false) == 0)
@@ -221,9 +221,9 @@ namespace DxfLib
                                 else if (Operators.CompareString(text, StringTable.Text43(), false) == 0)
                                 {
                                     ReadObjects();
-                                    if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                                    if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                                     {
-                                        NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                                        NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                                     }
                                 }
                                 else
@@ -252,10 +252,10 @@ namespace DxfLib
                     Interaction.MsgBox(ex.Message);
                 }
 
-                ToplamEnt = groupCodeDepth;
-                if (Operators.ConditionalCompareObjectLess(currentHandle, NewLateBinding.LateGet(lastObject, null, StringTable.Text44(), new object[0], null, null, null), false))
+                ToplamEnt = entityCount;
+                if (Operators.ConditionalCompareObjectLess(lineNumber, NewLateBinding.LateGet(progressBar, null, StringTable.Text44(), new object[0], null, null, null), false))
                 {
-                    NewLateBinding.LateSet(lastObject, null, StringTable.Text33(), new object[] { currentHandle }, null, null);
+                    NewLateBinding.LateSet(progressBar, null, StringTable.Text33(), new object[] { lineNumber }, null, null);
                 }
 
                 // Closing happens outside the try block so it also runs after an exception. The
@@ -278,23 +278,22 @@ namespace DxfLib
                     NewLateBinding.LateSetComplex(NewLateBinding.LateGet(NewLateBinding.LateGet(MyActivedoc1, null, StringTable.Text5(), new object[0], null, null, null), null, StringTable.Text6(), new object[0], null, null, null), null, StringTable.Text7(), new object[] { vector }, null, null, false, true);
                 }
 
-                if (isReadingEntities)
+                if (isExternalReference)
                 {
                     // The placeholder layer is created only when it does not exist yet, so
                     // repeated external-reference loads share one layer.
-                    if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text45(), new object[] { StringTable.Text46() }, null, null, null), false, false))
+                    if (Operators.ConditionalCompareObjectEqual(NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text45(), new object[] { StringTable.Text46() }, null, null, null), false, false))
                     {
                         layers = new Layers();
                         layers.color = new AciColor(1f, 1f, 1f);
                         layers.Name = StringTable.Text46();
-                        layers.LineType = (CizgiTipi)NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text19() }, null, null, null);
+                        layers.LineType = (CizgiTipi)NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text19() }, null, null, null);
                         layers.Plot = true;
                         layers._LineWeight = LineWeight.ByDefaultİndex;
-                        object activeDoc = currentObject;
                         // The document's id counter is incremented first, and the new value
                         // becomes the layer's id, so every layer gets a fresh id.
                         NewLateBinding.LateSet(activeDoc, null, StringTable.Text48(), new object[] { Operators.AddObject(NewLateBinding.LateGet(activeDoc, null, StringTable.Text48(), new object[0], null, null, null), 1) }, null, null);
-                        layers.GlID = Conversions.ToInteger(NewLateBinding.LateGet(currentObject, null, StringTable.Text48(), new object[0], null, null, null));
+                        layers.GlID = Conversions.ToInteger(NewLateBinding.LateGet(activeDoc, null, StringTable.Text48(), new object[0], null, null, null));
                         // A normal (not pinned) GCHandle keeps the layer reachable, and its IntPtr
                         // is stored as the layer's handle. Nothing here frees it.
                         GCHandle gCHandle = GCHandle.Alloc(layers);
@@ -307,7 +306,7 @@ namespace DxfLib
                         // Only the second argument is copied back, because the late-bound add may
                         // replace the layer object passed by reference.
                         bool[] CopyBack = new bool[2] { false, true };
-                        NewLateBinding.LateCall(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text5(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text17(), Arguments, null, null, CopyBack, true);
+                        NewLateBinding.LateCall(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text5(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text17(), Arguments, null, null, CopyBack, true);
                         if (CopyBack[1])
                         {
                             layers = (Layers)Conversions.ChangeType(RuntimeHelpers.GetObjectValue(Arguments[1]), typeof(Layers));
@@ -318,9 +317,9 @@ namespace DxfLib
                         layers.LineKalinlikAyarla((int)layers._LineWeight);
                     }
 
-                    Layers imageLayer = (Layers)NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text46() }, null, null, null);
-                    CizgiTipi Sinir = (CizgiTipi)NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text16() }, null, null, null);
-                    object origin = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(currentObject, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text49(), new object[0], null, null, null), null, StringTable.Text7(), new object[0], null, null, null);
+                    Layers imageLayer = (Layers)NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text46() }, null, null, null);
+                    CizgiTipi Sinir = (CizgiTipi)NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null), null, StringTable.Text47(), new object[] { StringTable.Text16() }, null, null, null);
+                    object origin = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(activeDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text49(), new object[0], null, null, null), null, StringTable.Text7(), new object[0], null, null, null);
                     // The placeholder is centred on the negated drawing origin. The default vector
                     // is used when no origin is set.
                     Vector a = (origin == null ? default(Vector) : (Vector)origin) * -1.0;
@@ -344,7 +343,7 @@ namespace DxfLib
                     }, imageLayer, 1.0, FileName, color, Sinir, LineWeight.ByLayerIndex);
                     img.FixRatio = true;
                     img._ImageName = FileName;
-                    ((Entity)img).TypeAlt = 779;
+                    img.TypeAlt = 779;
                     // The image takes ownership of the parsed entities.
                     img.ext_ref_obj_list = entities;
                     // Each entity is taken out of its layer's collection, so it is reached only
@@ -357,7 +356,7 @@ namespace DxfLib
                     // Put back the document collections captured before parsing, so block, object,
                     // line type, style and layer tables from the referenced file do not stay in
                     // the document.
-                    NewLateBinding.LateSet(ActiveDocHost.ActiveDoc1, null, StringTable.Text25(), new object[] { block }, null, null);
+                    NewLateBinding.LateSet(ActiveDocHost.ActiveDoc1, null, StringTable.Text25(), new object[] { blocks }, null, null);
                     NewLateBinding.LateSet(ActiveDocHost.ActiveDoc1, null, StringTable.Text26(), new object[] { objectCollection }, null, null);
                     NewLateBinding.LateSet(ActiveDocHost.ActiveDoc1, null, StringTable.Text13(), new object[] { lineTypes }, null, null);
                     NewLateBinding.LateSet(ActiveDocHost.ActiveDoc1, null, StringTable.Text27(), new object[] { dimStyle }, null, null);
@@ -367,11 +366,11 @@ namespace DxfLib
 
                 // Clear the flag before the text-style pass, so later reads are not treated as an
                 // external reference.
-                isReadingEntities = false;
+                isExternalReference = false;
                 // The segment type is a value type, so updating a copy changes nothing. Each line
                 // type's segment list is rebuilt from the updated copies, keeping every segment
                 // and its order.
-                foreach (CizgiTipi item in (IEnumerable)NewLateBinding.LateGet(currentObject, null, StringTable.Text13(), new object[0], null, null, null))
+                foreach (CizgiTipi item in (IEnumerable)NewLateBinding.LateGet(activeDoc, null, StringTable.Text13(), new object[0], null, null, null))
                 {
                     Collection collection = new Collection();
                     foreach (object segment in item.segments)
@@ -384,13 +383,13 @@ namespace DxfLib
                         {
                             if (cizgiTipiSegType.textstylehandle != null)
                             {
-                                if (lineTypeTable.Contains(cizgiTipiSegType.textstylehandle))
+                                if (textStyleTable.Contains(cizgiTipiSegType.textstylehandle))
                                 {
-                                    var rHS = RuntimeHelpers.GetObjectValue(lineTypeTable[cizgiTipiSegType.textstylehandle]);
+                                    var style = RuntimeHelpers.GetObjectValue(textStyleTable[cizgiTipiSegType.textstylehandle]);
                                     object textStyles = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text28(), new object[0], null, null, null);
                                     object[] Arguments2 = new object[1]
                                     {
-                                        NewLateBinding.LateGet(rHS, null, StringTable.Text50(), new object[0], null, null, null)
+                                        NewLateBinding.LateGet(style, null, StringTable.Text50(), new object[0], null, null, null)
                                     };
                                     // The name argument is passed by reference. If the lookup
                                     // changes it, the new name is written back to the table entry.
@@ -401,7 +400,7 @@ namespace DxfLib
                                     object obj = NewLateBinding.LateGet(textStyles, null, StringTable.Text47(), Arguments2, null, null, array);
                                     if (array[0])
                                     {
-                                        NewLateBinding.LateSetComplex(rHS, null, StringTable.Text50(), new object[1]
+                                        NewLateBinding.LateSetComplex(style, null, StringTable.Text50(), new object[1]
                                         {
                                             Arguments2[0]
                                         }, null, null, true, false);
@@ -447,8 +446,8 @@ namespace DxfLib
                 // Both lookup tables are emptied so the next import starts without handles from
                 // this file.
                 blockTable.Clear();
-                lineTypeTable.Clear();
-                return currentObject;
+                textStyleTable.Clear();
+                return activeDoc;
             }
         }
     }

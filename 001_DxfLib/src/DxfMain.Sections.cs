@@ -18,7 +18,7 @@ namespace DxfLib
         private string lastCode;
 
         /// <summary>
-        /// Reads one record: a group-code line and a value line. currentHandle counts the lines
+        /// Reads one record: a group-code line and a value line. lineNumber counts the lines
         /// read. At the end of the file lastValue becomes null, and a call after that ends the read
         /// with an exception.
         /// </summary>
@@ -38,7 +38,7 @@ namespace DxfLib
 
             lastCode = reader.ReadLine().Trim();
             lastValue = reader.ReadLine();
-            currentHandle = checked(currentHandle + (lastValue == null ? 1L : 2L));
+            lineNumber = checked(lineNumber + (lastValue == null ? 1L : 2L));
         }
 
         /// <summary>A binary DXF starts with its sentinel; the stream is left at its start.</summary>
@@ -116,20 +116,20 @@ namespace DxfLib
 
         private CizgiTipi LineType(string name, CizgiTipi otherwise)
         {
-            Collection lineTypes = (Collection)cachedValue;
+            Collection lineTypes = (Collection)documentLineTypes;
             return name != null && lineTypes.Contains(name) ? (CizgiTipi)lineTypes[name] : otherwise;
         }
 
         /// <summary>Steps the document's id counter of that name, as opendxf does for a new layer, and returns it.</summary>
         private int NextId(string counter)
         {
-            NewLateBinding.LateSet(currentObject, null, counter, new object[] { Operators.AddObject(NewLateBinding.LateGet(currentObject, null, counter, new object[0], null, null, null), 1) }, null, null);
-            return Conversions.ToInteger(NewLateBinding.LateGet(currentObject, null, counter, new object[0], null, null, null));
+            NewLateBinding.LateSet(activeDoc, null, counter, new object[] { Operators.AddObject(NewLateBinding.LateGet(activeDoc, null, counter, new object[0], null, null, null), 1) }, null, null);
+            return Conversions.ToInteger(NewLateBinding.LateGet(activeDoc, null, counter, new object[0], null, null, null));
         }
 
         private TextStylesInfo TextStyle(string name)
         {
-            Dictionary<string, TextStylesInfo> styles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(currentObject, null, StringTable.Text28(), new object[0], null, null, null);
+            Dictionary<string, TextStylesInfo> styles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(activeDoc, null, StringTable.Text28(), new object[0], null, null, null);
             TextStylesInfo style;
             // A style the document lacks falls back to the one opendxf gives such line types.
             return styles.TryGetValue(name, out style) ? style : styles[StringTable.Text51()];
@@ -162,7 +162,7 @@ namespace DxfLib
 
         /// <summary>
         /// Gives the document the file's line types, layers, text styles and dimension styles it
-        /// lacks (by name). The text styles are also kept in lineTypeTable by their handle, the
+        /// lacks (by name). The text styles are also kept in textStyleTable by their handle, the
         /// handle the line-type segments name them by.
         /// </summary>
         private void readTables()
@@ -186,7 +186,7 @@ namespace DxfLib
 
                 if (kind == StringTable.Text1072())
                 {
-                    Collection lineTypes = (Collection)cachedValue;
+                    Collection lineTypes = (Collection)documentLineTypes;
                     CizgiTipi lineType = new CizgiTipi();
                     lineType.name = name;
                     lineType.description = Group(groups, StringTable.Text223(), null);
@@ -230,7 +230,7 @@ namespace DxfLib
                 }
                 else if (kind == StringTable.Text1073())
                 {
-                    Dictionary<string, Layers> layerTable = (Dictionary<string, Layers>)pendingHandle;
+                    Dictionary<string, Layers> layerTable = (Dictionary<string, Layers>)documentLayers;
                     if (layerTable.ContainsKey(name))
                     {
                         continue;
@@ -250,7 +250,7 @@ namespace DxfLib
                 }
                 else if (kind == StringTable.Text1074())
                 {
-                    Dictionary<string, TextStylesInfo> styles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(currentObject, null, StringTable.Text28(), new object[0], null, null, null);
+                    Dictionary<string, TextStylesInfo> styles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(activeDoc, null, StringTable.Text28(), new object[0], null, null, null);
                     TextStylesInfo style = new TextStylesInfo();
                     style.Name = name;
                     if (!styles.ContainsKey(name))
@@ -259,14 +259,14 @@ namespace DxfLib
                     }
 
                     string handle = Group(groups, StringTable.Text573(), null);
-                    if (handle != null && !lineTypeTable.Contains(handle))
+                    if (handle != null && !textStyleTable.Contains(handle))
                     {
-                        lineTypeTable.Add(style, handle);
+                        textStyleTable.Add(style, handle);
                     }
                 }
                 else if (kind == StringTable.Text1078())
                 {
-                    Dictionary<string, DimensionStyle> dimStyles = (Dictionary<string, DimensionStyle>)NewLateBinding.LateGet(currentObject, null, StringTable.Text27(), new object[0], null, null, null);
+                    Dictionary<string, DimensionStyle> dimStyles = (Dictionary<string, DimensionStyle>)NewLateBinding.LateGet(activeDoc, null, StringTable.Text27(), new object[0], null, null, null);
                     if (!dimStyles.ContainsKey(name))
                     {
                         DimensionStyle dimStyle = new DimensionStyle();
@@ -314,7 +314,7 @@ namespace DxfLib
                     blockTable.Add(currentBlock, currentBlock.Handledxf);
                 }
 
-                Collection documentBlocks = (Collection)NewLateBinding.LateGet(currentObject, null, StringTable.Text25(), new object[0], null, null, null);
+                Collection documentBlocks = (Collection)NewLateBinding.LateGet(activeDoc, null, StringTable.Text25(), new object[0], null, null, null);
                 if (currentBlock.Name != null && !currentBlock.Name.StartsWith(StringTable.Text1090(), StringComparison.OrdinalIgnoreCase) && !currentBlock.Name.StartsWith(StringTable.Text1091(), StringComparison.OrdinalIgnoreCase) && !documentBlocks.Contains(currentBlock.Name))
                 {
                     documentBlocks.Add(currentBlock, currentBlock.Name);
@@ -342,8 +342,8 @@ namespace DxfLib
                 {
                     entity.Handle = GCHandle.ToIntPtr(GCHandle.Alloc(entity));
                     entity._Layer.CollectionEntities.Add(entity.Handle);
-                    groupCodeDepth = checked(groupCodeDepth + 1);
-                    if (isReadingEntities)
+                    entityCount = checked(entityCount + 1);
+                    if (isExternalReference)
                     {
                         entities.Add(entity);
                     }
@@ -365,9 +365,9 @@ namespace DxfLib
 
                 List<string[]> groups = ReadGroups();
                 string handle = Group(groups, StringTable.Text573(), null);
-                if (groupTable != null && handle != null)
+                if (pendingImages != null && handle != null)
                 {
-                    foreach (Images image in groupTable)
+                    foreach (Images image in pendingImages)
                     {
                         if (image.HandleDefinition == handle)
                         {
@@ -391,12 +391,12 @@ namespace DxfLib
             lineTypeName = Group(groups, StringTable.Text251(), null);
             styleName = Group(groups, StringTable.Text249(), StringTable.Text51());
             Layers layer;
-            if (!((Dictionary<string, Layers>)pendingHandle).TryGetValue(layerName, out layer))
+            if (!((Dictionary<string, Layers>)documentLayers).TryGetValue(layerName, out layer))
             {
-                layer = (Layers)defaultObject;
+                layer = (Layers)defaultLayer;
             }
 
-            CizgiTipi lineType = LineType(lineTypeName, (CizgiTipi)currentEntityState);
+            CizgiTipi lineType = LineType(lineTypeName, (CizgiTipi)defaultLineType);
             AciColor color = Color(groups, currentColor);
             LineWeight weight = (LineWeight)(int)Number(groups, StringTable.Text429(), (int)LineWeight.ByLayer);
             Vector origin = Point(groups, StringTable.Text226(), StringTable.Text228(), StringTable.Text229());
@@ -470,12 +470,12 @@ namespace DxfLib
                 image.HandleDefinition = Group(groups, StringTable.Text675(), null);
                 image.HandleReactor = Group(groups, StringTable.Text664(), null);
                 // The file name comes with the image's definition in the objects section.
-                if (groupTable == null)
+                if (pendingImages == null)
                 {
-                    groupTable = new Collection();
+                    pendingImages = new Collection();
                 }
 
-                groupTable.Add(image);
+                pendingImages.Add(image);
                 entity = image;
             }
             else

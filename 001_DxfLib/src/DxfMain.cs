@@ -17,19 +17,19 @@ namespace DxfLib
         private StreamReader reader;
         private int pairIndex;
         private string lastValue;
-        private long currentHandle;
-        private long handleIncrement;
+        private long lineNumber;
+        private long lineCount;
         
         // DXF Parse Objects
-        private object pendingObject;
-        private object currentObject;
-        private object lastObject;
+        private object mainForm;
+        private object activeDoc;
+        private object progressBar;
         private List<string> headerLines;
         private List<string> rawLines;
         private Vector normalVector;
         
         // Collections to host objects
-        private bool isReadingEntities;
+        private bool isExternalReference;
         private List<Entity> entities;
         
         // Objects read from file 
@@ -43,18 +43,18 @@ namespace DxfLib
         
         // Global Colections
         private Collection blockTable;
-        private Collection lineTypeTable;
+        private Collection textStyleTable;
         
         // Flags and Counters
         private bool hasEntityData;
         private AciColor currentColor;
-        private object currentEntityState;
-        private object pendingHandle;
-        private object cachedValue;
-        private object defaultObject;
-        private Collection groupTable;
+        private object defaultLineType;
+        private object documentLayers;
+        private object documentLineTypes;
+        private object defaultLayer;
+        private Collection pendingImages;
         private long entityHandle;
-        private int groupCodeDepth;
+        private int entityCount;
         private string currentSection;
         private Hatch currentHatch;
 
@@ -70,23 +70,22 @@ namespace DxfLib
             // rather than null, so string comparisons on them before any file is read do not meet
             // a null.
             this.lastValue = App.Text.StringTable.Text4();
-            this.currentHandle = 0L;
-            // Starts at 1 so that stepping currentHandle by it from 0 gives 1, 2, 3 rather than
-            // repeating 0.
-            this.handleIncrement = 1L;
+            this.lineNumber = 0L;
+            // opendxf sets the file's real line count before it reads.
+            this.lineCount = 1L;
             this.headerLines = new List<string>();
             this.rawLines = new List<string>();
-            this.isReadingEntities = false;
+            this.isExternalReference = false;
             this.layerName = App.Text.StringTable.Text4();
             this.lineTypeName = App.Text.StringTable.Text4();
             this.styleName = App.Text.StringTable.Text4();
             this.blockTable = new Collection();
-            this.lineTypeTable = new Collection();
-            // Left null on purpose, unlike blockTable and lineTypeTable, which are created empty
+            this.textStyleTable = new Collection();
+            // Left null on purpose, unlike blockTable and textStyleTable, which are created empty
             // just above.
-            this.groupTable = null;
+            this.pendingImages = null;
             this.entityHandle = 0L;
-            this.groupCodeDepth = 0;
+            this.entityCount = 0;
             this.currentSection = App.Text.StringTable.Text4();
         }
     }
