@@ -38,7 +38,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text524());
             file.WriteLine(StringTable.Text992());
             file.WriteLine(StringTable.Text988());
-            file.WriteLine(Notes);
+            file.WriteLine(MlineStyleDictionaryHandle);
             file.WriteLine(StringTable.Text524());
             file.WriteLine(StringTable.Text993());
             file.WriteLine(StringTable.Text988());
@@ -56,7 +56,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text988());
             file.WriteLine(StringTable.Text1000());
 
-            bool bvw = false;
+            bool hasImages = false;
             object layouts = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
             foreach (object layout in (IEnumerable)layouts)
             {
@@ -67,7 +67,7 @@ namespace DxfLib
                     Entity en = (Entity)gch.Target;
                     switch (en.Type)
                     {
-                        case 40:
+                        case (int)EntTypeEnum.InstalledImage:
                             {
                                 Images im = (Images)en;
                                 object imageManager = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text163(), new object[0], null, null, null);
@@ -107,7 +107,7 @@ namespace DxfLib
                                 file.WriteLine(StringTable.Text986());
                                 file.WriteLine(StringTable.Text504());
                                 file.WriteLine(StringTable.Text241());
-                                bvw = true;
+                                hasImages = true;
                                 break;
                             }
                     }
@@ -183,7 +183,7 @@ namespace DxfLib
                     IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
                     GCHandle gch = GCHandle.FromIntPtr(pointer);
                     Entity en = (Entity)gch.Target;
-                    if (en.Type == 3 && en.TypeAlt == 759)
+                    if (en.Type == (int)EntTypeEnum.Polyline && en.TypeAlt == 759)
                     {
                         PolyLineObj polyline = (PolyLineObj)en;
                         if (polyline.spatial_filter_ref_handle != IntPtr.Zero)
@@ -331,7 +331,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text208());
             file.WriteLine(StringTable.Text125());
             file.WriteLine(StringTable.Text366());
-            file.WriteLine(Notes);
+            file.WriteLine(MlineStyleDictionaryHandle);
             file.WriteLine(StringTable.Text662());
             file.WriteLine(StringTable.Text162());
             file.WriteLine(StringTable.Text554());
@@ -345,7 +345,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text504());
             file.WriteLine(StringTable.Text241());
 
-            foreach (object item in (IEnumerable)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text766(), new object[0], null, null, null))
+            foreach (object item in (IEnumerable)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text766(), new object[0], null, null, null))
             {
                 MultilineStructure sty = item == null ? default(MultilineStructure) : (MultilineStructure)item;
                 file.WriteLine(StringTable.Text223());
@@ -411,7 +411,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text504());
             file.WriteLine(StringTable.Text521());
 
-            if (bvw)
+            if (hasImages)
             {
                 file.WriteLine(StringTable.Text208());
                 file.WriteLine(StringTable.Text125());
@@ -438,7 +438,7 @@ namespace DxfLib
                         IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
                         GCHandle gch = GCHandle.FromIntPtr(pointer);
                         Entity en = (Entity)gch.Target;
-                        if (en.Type == 40)
+                        if (en.Type == (int)EntTypeEnum.InstalledImage)
                         {
                             Images im = (Images)en;
                             object imageManager = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text163(), new object[0], null, null, null);
@@ -548,7 +548,7 @@ namespace DxfLib
                     IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
                     GCHandle gch = GCHandle.FromIntPtr(pointer);
                     Entity en = (Entity)gch.Target;
-                    if (en.Type == 40)
+                    if (en.Type == (int)EntTypeEnum.InstalledImage)
                     {
                         Images im = (Images)en;
                         object imageManager = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text163(), new object[0], null, null, null);
@@ -997,7 +997,7 @@ namespace DxfLib
             file.WriteLine(StringTable.Text1050());
             file.WriteLine(StringTable.Text1051());
 
-            foreach (object item in (IEnumerable)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text766(), new object[0], null, null, null))
+            foreach (object item in (IEnumerable)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text766(), new object[0], null, null, null))
             {
                 MultilineStructure sty = item == null ? default(MultilineStructure) : (MultilineStructure)item;
                 file.WriteLine(StringTable.Text208());
@@ -1007,11 +1007,11 @@ namespace DxfLib
                 file.WriteLine(StringTable.Text662());
                 file.WriteLine(StringTable.Text162());
                 file.WriteLine(StringTable.Text554());
-                file.WriteLine(Notes);
+                file.WriteLine(MlineStyleDictionaryHandle);
                 file.WriteLine(StringTable.Text662());
                 file.WriteLine(StringTable.Text666());
                 file.WriteLine(StringTable.Text554());
-                file.WriteLine(Notes);
+                file.WriteLine(MlineStyleDictionaryHandle);
                 file.WriteLine(StringTable.Text555());
                 file.WriteLine(StringTable.Text135());
                 file.WriteLine(StringTable.Text209());

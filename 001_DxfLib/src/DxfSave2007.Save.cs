@@ -17,8 +17,8 @@ namespace DxfLib
             // Checked arithmetic makes this throw OverflowException rather than wrap to a negative
             // handle once the counter reaches int.MaxValue. Each call advances the counter, so no
             // two calls return the same handle.
-            BufferSize = checked(BufferSize + 1);
-            return BufferSize.ToString(StringTable.Text169());
+            LastHandle = checked(LastHandle + 1);
+            return LastHandle.ToString(StringTable.Text169());
         }
 
         public void dxfSaveModule(string FileName, object myMainForm1, object MyActivedoc1, object ToolStripKoordinat1, ref int ToplamEnt, bool mapConvert1, int KaynakEpsg1, int HedefEpgs1, bool secimdikkatealinsin1)
@@ -26,19 +26,19 @@ namespace DxfLib
             DxfState.SourceEpsg = KaynakEpsg1;
             DxfState.TargetEpsg = HedefEpgs1;
             DxfState.ConvertMap = mapConvert1;
-            UserData = RuntimeHelpers.GetObjectValue(myMainForm1);
-            ExtensionData = RuntimeHelpers.GetObjectValue(MyActivedoc1);
-            IsReadOnly = secimdikkatealinsin1;
+            MainForm = RuntimeHelpers.GetObjectValue(myMainForm1);
+            ActiveDoc = RuntimeHelpers.GetObjectValue(MyActivedoc1);
+            SelectionOnly = secimdikkatealinsin1;
 
             if (DxfState.ConvertMap)
             {
                 // The converter is fetched only when conversion is requested, so it is left unset
                 // for plain exports.
-                DxfState.Converter = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet((object)ActiveDocHost.ActiveMainform1, null, StringTable.Text12(), new object[0], null, null, null));
+                DxfState.Converter = RuntimeHelpers.GetObjectValue(NewLateBinding.LateGet(ActiveDocHost.ActiveMainform1, null, StringTable.Text12(), new object[0], null, null, null));
             }
 
             // Mark every item of the active document's selection as selected.
-            object document = NewLateBinding.LateGet((object)ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null);
+            object document = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null);
             object items = NewLateBinding.LateGet(document, null, StringTable.Text1066(), new object[0], null, null, null);
             // The loop runs from 0 to Count − 1, so an empty selection skips the body entirely.
             object lastIndex = Operators.SubtractObject(NewLateBinding.LateGet(items, null, StringTable.Text14(), new object[0], null, null, null), 1);
@@ -48,7 +48,7 @@ namespace DxfLib
             {
                 do
                 {
-                    object currentDocument = NewLateBinding.LateGet((object)ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null);
+                    object currentDocument = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null);
                     object[] arguments = new object[] { index };
                     bool[] copyBack = new bool[] { true };
                     object item = NewLateBinding.LateGet(currentDocument, null, StringTable.Text1066(), arguments, null, null, copyBack);
@@ -69,10 +69,10 @@ namespace DxfLib
             }
 
             // When only the selection is exported, entities across all layers are counted first.
-            if (IsReadOnly)
+            if (SelectionOnly)
             {
                 int selectedCount = 0;
-                object layerSource = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ExtensionData, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+                object layerSource = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
                 foreach (Layers layer in (IEnumerable)layerSource)
                 {
                     foreach (IntPtr entityPointer in layer.CollectionEntities)
@@ -80,7 +80,7 @@ namespace DxfLib
                         GCHandle entityHandle = GCHandle.FromIntPtr(entityPointer);
                         Entity entity = (Entity)entityHandle.Target;
                         bool counted = false;
-                        if (IsReadOnly && entity.Selected)
+                        if (SelectionOnly && entity.Selected)
                         {
                             counted = true;
                         }

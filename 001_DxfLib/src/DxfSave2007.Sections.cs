@@ -104,14 +104,14 @@ namespace DxfLib
         /// </summary>
         private void dxfsaveTables(StreamWriter file)
         {
-            // SaveObjects writes the multiline-style dictionary under the handle in Notes, which
+            // SaveObjects writes the multiline-style dictionary under the handle in MlineStyleDictionaryHandle, which
             // nothing else sets.
-            Notes = NextHandle();
-            List<CizgiTipi> lineTypes = ((IEnumerable)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text13(), new object[0], null, null, null)).Cast<CizgiTipi>().ToList();
-            List<Layers> layers = ((IEnumerable)NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ExtensionData, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null)).Cast<Layers>().ToList();
-            Dictionary<string, TextStylesInfo> textStyles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text28(), new object[0], null, null, null);
-            Dictionary<string, DimensionStyle> dimStyles = (Dictionary<string, DimensionStyle>)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text27(), new object[0], null, null, null);
-            List<Block> blocks = ((IEnumerable)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text25(), new object[0], null, null, null)).Cast<Block>().ToList();
+            MlineStyleDictionaryHandle = NextHandle();
+            List<CizgiTipi> lineTypes = ((IEnumerable)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text13(), new object[0], null, null, null)).Cast<CizgiTipi>().ToList();
+            List<Layers> layers = ((IEnumerable)NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null)).Cast<Layers>().ToList();
+            Dictionary<string, TextStylesInfo> textStyles = (Dictionary<string, TextStylesInfo>)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text28(), new object[0], null, null, null);
+            Dictionary<string, DimensionStyle> dimStyles = (Dictionary<string, DimensionStyle>)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text27(), new object[0], null, null, null);
+            List<Block> blocks = ((IEnumerable)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text25(), new object[0], null, null, null)).Cast<Block>().ToList();
             // Line-type segments name their text style by its handle, so the styles get theirs first.
             Dictionary<TextStylesInfo, string> styleHandles = textStyles.Values.ToDictionary(style => style, style => NextHandle());
 
@@ -212,7 +212,7 @@ namespace DxfLib
                 WriteBlock(file, space[0], space[1], default(Vector), new List<IntPtr>());
             }
 
-            foreach (Block block in (IEnumerable)NewLateBinding.LateGet(ExtensionData, null, StringTable.Text25(), new object[0], null, null, null))
+            foreach (Block block in (IEnumerable)NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text25(), new object[0], null, null, null))
             {
                 WriteBlock(file, block.Name, block.Handledxf, block.Origin, block.Objects);
             }
@@ -250,13 +250,13 @@ namespace DxfLib
         {
             WritePair(file, StringTable.Text24(), StringTable.Text37());
             WritePair(file, StringTable.Text121(), StringTable.Text42());
-            object layerSource = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ExtensionData, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+            object layerSource = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDoc, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
             foreach (Layers layer in (IEnumerable)layerSource)
             {
                 foreach (IntPtr pointer in layer.CollectionEntities)
                 {
                     Entity entity = (Entity)GCHandle.FromIntPtr(pointer).Target;
-                    if (!IsReadOnly || entity.Selected)
+                    if (!SelectionOnly || entity.Selected)
                     {
                         WriteEntity(file, entity, StringTable.Text698());
                     }

@@ -1,4 +1,3 @@
-using System;
 using System.IO;
 using App.Text;
 
@@ -11,18 +10,18 @@ namespace DxfLib
         {
             this.FileFlags = 0;
             this.HeaderText = StringTable.Text4();
-            this.Position = Convert.ToInt64(0);
+            this.Position = 0L;
             // Starts at 1, while Position starts at 0.
-            this.NextHandle2 = Convert.ToInt64(1);
+            this.NextHandle2 = 1L;
             this.Comments = StringTable.Text4();
             this.Description = StringTable.Text4();
             this.Author = StringTable.Text4();
             this.Precision = 0;
             this.ProductName = StringTable.Text4();
             this.ProductVersion = StringTable.Text4();
-            this.Notes = StringTable.Text4();
-            // Size is 30000.
-            this.BufferSize = 30000;
+            this.MlineStyleDictionaryHandle = StringTable.Text4();
+            // NextHandle steps this before each use, so the first handle is 30001.
+            this.LastHandle = 30000;
         }
 
         /// <summary>
@@ -69,8 +68,8 @@ namespace DxfLib
         private string HeaderText;
         private long Position;
         private long NextHandle2;
-        private object UserData;
-        private object ExtensionData;
+        private object MainForm;
+        private object ActiveDoc;
         private object Payload;
         private string Comments;
         private string Description;
@@ -79,8 +78,8 @@ namespace DxfLib
         private string ProductName;
         private string ProductVersion;
         private bool IsEmbedded;
-        private bool IsReadOnly;
-        private string Notes;
-        private int BufferSize;
+        private bool SelectionOnly;
+        private string MlineStyleDictionaryHandle;
+        private int LastHandle;
     }
 }
