@@ -57,12 +57,12 @@ namespace DxfLib
             file.WriteLine(StringTable.Text1000());
 
             bool hasImages = false;
-            object layouts = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
-            foreach (object layout in (IEnumerable)layouts)
+            object layers = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+            foreach (object layer in (IEnumerable)layers)
             {
-                foreach (object entitypointeur in (IEnumerable)NewLateBinding.LateGet(layout, null, StringTable.Text1001(), new object[0], null, null, null))
+                foreach (object entityPointer in (IEnumerable)NewLateBinding.LateGet(layer, null, StringTable.Text1001(), new object[0], null, null, null))
                 {
-                    IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
+                    IntPtr pointer = entityPointer == null ? IntPtr.Zero : (IntPtr)entityPointer;
                     GCHandle gch = GCHandle.FromIntPtr(pointer);
                     Entity en = (Entity)gch.Target;
                     switch (en.Type)
@@ -78,19 +78,19 @@ namespace DxfLib
                                 {
                                     im.ImageName = Conversions.ToString(args[0]);
                                 }
-                                string handle7 = im.dxfhandle;
+                                string imageHandle = im.dxfhandle;
                                 file.WriteLine(StringTable.Text208());
                                 file.WriteLine(StringTable.Text128());
                                 file.WriteLine(StringTable.Text366());
                                 file.WriteLine(im.HandleReactor);
                                 file.WriteLine(StringTable.Text554());
-                                file.WriteLine(handle7);
+                                file.WriteLine(imageHandle);
                                 file.WriteLine(StringTable.Text555());
                                 file.WriteLine(StringTable.Text1002());
                                 file.WriteLine(StringTable.Text211());
                                 file.WriteLine(StringTable.Text532());
                                 file.WriteLine(StringTable.Text554());
-                                file.WriteLine(handle7);
+                                file.WriteLine(imageHandle);
                                 file.WriteLine(StringTable.Text208());
                                 file.WriteLine(StringTable.Text125());
                                 file.WriteLine(StringTable.Text366());
@@ -175,12 +175,12 @@ namespace DxfLib
             file.WriteLine(StringTable.Text504());
             file.WriteLine(StringTable.Text521());
 
-            layouts = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
-            foreach (object layout in (IEnumerable)layouts)
+            layers = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+            foreach (object layer in (IEnumerable)layers)
             {
-                foreach (object entitypointeur in (IEnumerable)NewLateBinding.LateGet(layout, null, StringTable.Text1001(), new object[0], null, null, null))
+                foreach (object entityPointer in (IEnumerable)NewLateBinding.LateGet(layer, null, StringTable.Text1001(), new object[0], null, null, null))
                 {
-                    IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
+                    IntPtr pointer = entityPointer == null ? IntPtr.Zero : (IntPtr)entityPointer;
                     GCHandle gch = GCHandle.FromIntPtr(pointer);
                     Entity en = (Entity)gch.Target;
                     if (en.Type == (int)EntTypeEnum.Polyline && en.TypeAlt == 759)
@@ -430,12 +430,12 @@ namespace DxfLib
                 file.WriteLine(StringTable.Text504());
                 file.WriteLine(StringTable.Text241());
 
-                layouts = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
-                foreach (object layout in (IEnumerable)layouts)
+                layers = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+                foreach (object layer in (IEnumerable)layers)
                 {
-                    foreach (object entitypointeur in (IEnumerable)NewLateBinding.LateGet(layout, null, StringTable.Text1001(), new object[0], null, null, null))
+                    foreach (object entityPointer in (IEnumerable)NewLateBinding.LateGet(layer, null, StringTable.Text1001(), new object[0], null, null, null))
                     {
-                        IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
+                        IntPtr pointer = entityPointer == null ? IntPtr.Zero : (IntPtr)entityPointer;
                         GCHandle gch = GCHandle.FromIntPtr(pointer);
                         Entity en = (Entity)gch.Target;
                         if (en.Type == (int)EntTypeEnum.InstalledImage)
@@ -540,12 +540,12 @@ namespace DxfLib
             file.WriteLine(StringTable.Text988());
             file.WriteLine(StringTable.Text748());
 
-            layouts = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
-            foreach (object layout in (IEnumerable)layouts)
+            layers = NewLateBinding.LateGet(NewLateBinding.LateGet(NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text21(), new object[0], null, null, null), null, StringTable.Text22(), new object[0], null, null, null), null, StringTable.Text649(), new object[0], null, null, null);
+            foreach (object layer in (IEnumerable)layers)
             {
-                foreach (object entitypointeur in (IEnumerable)NewLateBinding.LateGet(layout, null, StringTable.Text1001(), new object[0], null, null, null))
+                foreach (object entityPointer in (IEnumerable)NewLateBinding.LateGet(layer, null, StringTable.Text1001(), new object[0], null, null, null))
                 {
-                    IntPtr pointer = entitypointeur == null ? IntPtr.Zero : (IntPtr)entitypointeur;
+                    IntPtr pointer = entityPointer == null ? IntPtr.Zero : (IntPtr)entityPointer;
                     GCHandle gch = GCHandle.FromIntPtr(pointer);
                     Entity en = (Entity)gch.Target;
                     if (en.Type == (int)EntTypeEnum.InstalledImage)
