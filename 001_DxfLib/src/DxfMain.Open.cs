@@ -387,22 +387,22 @@ namespace DxfLib
                                 {
                                     var style = RuntimeHelpers.GetObjectValue(textStyleTable[cizgiTipiSegType.textstylehandle]);
                                     object textStyles = NewLateBinding.LateGet(ActiveDocHost.ActiveDoc1, null, StringTable.Text28(), new object[0], null, null, null);
-                                    object[] Arguments2 = new object[1]
+                                    object[] arguments = new object[1]
                                     {
                                         NewLateBinding.LateGet(style, null, StringTable.Text50(), new object[0], null, null, null)
                                     };
                                     // The name argument is passed by reference. If the lookup
                                     // changes it, the new name is written back to the table entry.
-                                    bool[] array = new bool[1]
+                                    bool[] copyBack = new bool[1]
                                     {
                                         true
                                     };
-                                    object obj = NewLateBinding.LateGet(textStyles, null, StringTable.Text47(), Arguments2, null, null, array);
-                                    if (array[0])
+                                    object obj = NewLateBinding.LateGet(textStyles, null, StringTable.Text47(), arguments, null, null, copyBack);
+                                    if (copyBack[0])
                                     {
                                         NewLateBinding.LateSetComplex(style, null, StringTable.Text50(), new object[1]
                                         {
-                                            Arguments2[0]
+                                            arguments[0]
                                         }, null, null, true, false);
                                     }
 
