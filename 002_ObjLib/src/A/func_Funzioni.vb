@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports TreeViewExplorer
 Imports System.Math
 Imports System.Drawing
 Imports Tao.OpenGl
@@ -123,7 +122,6 @@ Module CadDraw
         If ObjLib.ActiveDocHost.FindCircle_3Point(pt1, pt2, pt3, circlecenter, circleradius) Then
             Dim startinganglecircle, endinganglecircle As Double
             Dim middleanglecircle As Double
-            Dim xc, yc As Double
             Dim angstep As Double
             Dim Vectorx As New ObjLib.Vector(1, 0, 0)
             Dim Vectorxy As New ObjLib.Vector

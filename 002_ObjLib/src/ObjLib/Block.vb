@@ -83,7 +83,7 @@ Public Class Block
             Dim obj1 As Entity
             Dim gch2 As GCHandle
             gch2 = GCHandle.FromIntPtr(ohandle2)
-            obj1 = CType(CType(gch2.Target, Entity), Entity)
+            obj1 = CType(gch2.Target, Entity)
 
             ' Inserts set ID to 1 only while their nested content draws, then back to 0.
             obj1.ID = 0
@@ -172,7 +172,7 @@ Public Class Block
 
             Dim gch2 As GCHandle
             gch2 = GCHandle.FromIntPtr(ohandle2)
-            Dim obj1 As Entity = DirectCast(DirectCast(gch2.Target, Entity), Entity)
+            Dim obj1 As Entity = DirectCast(gch2.Target, Entity)
             If obj1.Type = EntTypeEnum.Polyline Then
                 Dim polylinea As PolyLineObj = DirectCast(obj1, PolyLineObj)
                 ' The pen colour permanently replaces the stored fill colour.
@@ -207,7 +207,7 @@ Public Class Block
 
                     Dim gch2 As GCHandle
                     gch2 = GCHandle.FromIntPtr(ohandle2)
-                    Dim obj1 As Entity = CType(CType(gch2.Target, Entity), Entity)
+                    Dim obj1 As Entity = CType(gch2.Target, Entity)
                     If obj1.Type = EntTypeEnum.MText Then
                         Continue For
                     End If

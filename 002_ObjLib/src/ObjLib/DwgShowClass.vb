@@ -22,9 +22,9 @@ Public Class DwgShowClass
     ''' <summary>
     ''' Dosya Acar 
     ''' </summary>
-    ''' <param name="MoveDwgToZeroMoveDwgToZero"></param>
+    ''' <param name="MoveDwgToZero"></param>
 
-    Shared Sub OpenDwg(ByVal MoveDwgToZeroMoveDwgToZero As Boolean)
+    Shared Sub OpenDwg(ByVal MoveDwgToZero As Boolean)
         Dim FileDiag As New OpenFileDialog
         FileDiag.Filter = s111
         FileDiag.ShowDialog()
@@ -33,7 +33,7 @@ Public Class DwgShowClass
         End If
         ' The shift uses m, the first viewport centre of the drawing just opened; a cancelled
         ' dialog moves nothing.
-        If MoveDwgToZeroMoveDwgToZero = True AndAlso FileDiag.FileName <> s49 Then
+        If MoveDwgToZero = True AndAlso FileDiag.FileName <> s49 Then
             ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(m.X, m.Y, 0.0#)
             MoveEntities(-m.X, -m.Y)
             ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(0, 0, 0)
@@ -304,7 +304,7 @@ Public Class DwgShowClass
         Dim q1 As PointF = New PointF(pRect.X, pRect.Y)
         Dim q2 As PointF = New PointF(pRect.X + pRect.Width, pRect.Y)
 
-        If MoveLinesIntersects(p1, p2, q1, q2) Then
+        If SegmentsIntersect(p1, p2, q1, q2) Then
             Return True
         End If
 
@@ -312,7 +312,7 @@ Public Class DwgShowClass
         q1 = q2
         q2 = New PointF(pRect.X + pRect.Width, pRect.Y + pRect.Height)
 
-        If MoveLinesIntersects(p1, p2, q1, q2) Then
+        If SegmentsIntersect(p1, p2, q1, q2) Then
             Return True
         End If
 
@@ -320,7 +320,7 @@ Public Class DwgShowClass
         q1 = q2
         q2 = New PointF(pRect.X, pRect.Y + pRect.Height)
 
-        If MoveLinesIntersects(p1, p2, q1, q2) Then
+        If SegmentsIntersect(p1, p2, q1, q2) Then
             Return True
         End If
 
@@ -328,14 +328,14 @@ Public Class DwgShowClass
         q1 = q2
         q2 = New PointF(pRect.X, pRect.Y)
 
-        If MoveLinesIntersects(p1, p2, q1, q2) Then
+        If SegmentsIntersect(p1, p2, q1, q2) Then
             Return True
         End If
 
         Return False
     End Function
 
-    Private Shared Function MoveLinesIntersects(ByVal p1 As PointF, ByVal p2 As PointF, ByVal q1 As PointF, ByVal q2 As PointF) As Boolean
+    Private Shared Function SegmentsIntersect(ByVal p1 As PointF, ByVal p2 As PointF, ByVal q1 As PointF, ByVal q2 As PointF) As Boolean
         Dim d1 As Single = Direction(q1, q2, p1)
         Dim d2 As Single = Direction(q1, q2, p2)
         Dim d3 As Single = Direction(p1, p2, q1)

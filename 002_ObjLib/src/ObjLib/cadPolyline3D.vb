@@ -26,11 +26,10 @@ Public Class cadPolyline3D
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
 
-        Dim ant As CSMath.XYZ = New CSMath.XYZ(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y, A.CadDraw.MoveOffset.Z)
         For Each v As Vertex3D In Ent.Vertices
 
 
-            v.Location += ant
+            v.Location += A.CadDraw.MoveOffset
         Next
 
     End Sub
