@@ -1,4 +1,4 @@
-Namespace A
+Namespace My.Resources
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
