@@ -27,14 +27,14 @@ Public Module ActiveDocHost
 
     ''' <summary>
     ''' The displacement of DwgShowClass.MoveEntities and the first viewport's centre. It is the
-    ''' value every MoveEnd reads as A.CadDraw.MoveOffset.
+    ''' value every MoveEnd reads as CadDraw.MoveOffset.
     ''' </summary>
     Public Property m As CSMath.XYZ
         Get
-            Return A.CadDraw.MoveOffset
+            Return CadDraw.MoveOffset
         End Get
         Set(value As CSMath.XYZ)
-            A.CadDraw.MoveOffset = value
+            CadDraw.MoveOffset = value
         End Set
     End Property
 

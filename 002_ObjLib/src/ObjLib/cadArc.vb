@@ -27,7 +27,7 @@ Public Class cadArc
 		BBox.Height = Ent.Radius * 2
 	End Sub
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
-		Ent.Center += A.CadDraw.MoveOffset
+		Ent.Center += CadDraw.MoveOffset
 	End Sub
 	Public Overrides Sub Draw(ByVal insert_mode As Boolean)
 		With Ent

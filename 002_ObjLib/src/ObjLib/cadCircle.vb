@@ -22,10 +22,10 @@ Public Class cadCircle
 		Entsharp = acadent
 	End Sub
 	''' <summary>
-	''' dx and dy are not used. The shift always comes from A.CadDraw.MoveOffset.
+	''' dx and dy are not used. The shift always comes from CadDraw.MoveOffset.
 	''' </summary>
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
-		Ent.Center += A.CadDraw.MoveOffset
+		Ent.Center += CadDraw.MoveOffset
 	End Sub
 	Public Overrides Sub CalcBoundingBox()
 		BBox.X = Ent.Center.X - Ent.Radius
@@ -66,7 +66,7 @@ Public Class cadCircle
 						Gl.glEnd()
 						Exit Sub
 					End If
-					A.CadDraw.DrawLineType(New Vector(p1.X, p1.Y, 0), New Vector(p2.X, p2.Y, 0), .LineType, .LineTypeScale)
+					CadDraw.DrawLineType(New Vector(p1.X, p1.Y, 0), New Vector(p2.X, p2.Y, 0), .LineType, .LineTypeScale)
 				Next
 			End If
 		End With

@@ -24,8 +24,8 @@ Public Class cadHatch
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
 		Dim MoveXY As XY
-		MoveXY = New XY(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y)
-		' Every boundary is shifted by A.CadDraw.MoveOffset; dx and dy are not used.
+		MoveXY = New XY(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y)
+		' Every boundary is shifted by CadDraw.MoveOffset; dx and dy are not used.
 		For Each Path As Hatch.BoundaryPath In Ent.Paths
 			If Path.IsPolyline Then
 				' polyline

@@ -26,7 +26,7 @@ Public Class cadInsert
 	End Sub
 	Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 		' dx and dy are not used. The list is rebuilt from the block's entities after the move.
-		Ent.InsertPoint += A.CadDraw.MoveOffset
+		Ent.InsertPoint += CadDraw.MoveOffset
 		Gl.glDeleteLists(glid, 1)
 		Gl.glNewList(glid, Gl.GL_COMPILE)
 		Gl.glPushMatrix()
@@ -160,8 +160,8 @@ Public Class cadInsert
 	Public Sub drawalt()
 		' The shared drawers can read these flags while block entities are drawn. InInsert is
 		' cleared at the end.
-		A.CadDraw.InInsert = True
-		A.CadDraw.InsertBase = Ent.InsertPoint
+		CadDraw.InInsert = True
+		CadDraw.InsertBase = Ent.InsertPoint
 
 		With Ent
 			For Each AEnt In .Block.Entities
@@ -176,59 +176,59 @@ Public Class cadInsert
 				Select Case AEnt.ObjectType
 
 					Case ACadSharp.ObjectType.LINE
-						' The drawers in A.CadDraw are shared. Each is pointed at the current
+						' The drawers in CadDraw are shared. Each is pointed at the current
 						' entity before Draw, so a drawer holds the last entity set.
-						A.CadDraw.LineEntity.Ent = AEnt
-						A.CadDraw.LineEntity.Draw(False)
+						CadDraw.LineEntity.Ent = AEnt
+						CadDraw.LineEntity.Draw(False)
 					Case ACadSharp.ObjectType.LWPOLYLINE
 						' polyline
-						A.CadDraw.LwPolylineEntity.Ent = AEnt
-						A.CadDraw.LwPolylineEntity.Draw(False)
+						CadDraw.LwPolylineEntity.Ent = AEnt
+						CadDraw.LwPolylineEntity.Draw(False)
 					Case ACadSharp.ObjectType.POLYLINE_3D
 						' polyline
-						A.CadDraw.Polyline3DEntity.Ent = AEnt
-						A.CadDraw.Polyline3DEntity.Draw(False)
+						CadDraw.Polyline3DEntity.Ent = AEnt
+						CadDraw.Polyline3DEntity.Draw(False)
 					Case ACadSharp.ObjectType.POINT
-						A.CadDraw.PointEntity.Ent = AEnt
-						A.CadDraw.PointEntity.Draw(False)
+						CadDraw.PointEntity.Ent = AEnt
+						CadDraw.PointEntity.Draw(False)
 					Case ACadSharp.ObjectType.CIRCLE
-						A.CadDraw.CircleEntity.Ent = AEnt
-						A.CadDraw.CircleEntity.Draw(False)
+						CadDraw.CircleEntity.Ent = AEnt
+						CadDraw.CircleEntity.Draw(False)
 					Case ACadSharp.ObjectType.ARC
-						A.CadDraw.ArcEntity.Ent = AEnt
-						A.CadDraw.ArcEntity.Draw(False)
+						CadDraw.ArcEntity.Ent = AEnt
+						CadDraw.ArcEntity.Draw(False)
 					Case ACadSharp.ObjectType.TEXT
-						A.CadDraw.TextEntity.Ent = AEnt
-						A.CadDraw.TextEntity.Draw(False)
+						CadDraw.TextEntity.Ent = AEnt
+						CadDraw.TextEntity.Draw(False)
 
 					Case ACadSharp.ObjectType.MTEXT
-						A.CadDraw.MTextEntity.Ent = AEnt
-						A.CadDraw.MTextEntity.Draw(False)
+						CadDraw.MTextEntity.Ent = AEnt
+						CadDraw.MTextEntity.Draw(False)
 					Case ACadSharp.ObjectType.HATCH
-						A.CadDraw.HatchEntity.Ent = AEnt
+						CadDraw.HatchEntity.Ent = AEnt
 						Gl.glPushMatrix()
-						A.CadDraw.HatchEntity.Draw(False)
+						CadDraw.HatchEntity.Draw(False)
 						Gl.glPopMatrix()
 
 					Case ACadSharp.ObjectType.SOLID
-						A.CadDraw.SolidEntity.Ent = AEnt
+						CadDraw.SolidEntity.Ent = AEnt
 						Gl.glPushMatrix()
-						A.CadDraw.SolidEntity.Draw(False)
+						CadDraw.SolidEntity.Draw(False)
 						Gl.glPopMatrix()
 
 					Case ACadSharp.ObjectType.INSERT
 
 						Gl.glPushMatrix()
-						A.CadDraw.InsertEntity.Ent = AEnt
+						CadDraw.InsertEntity.Ent = AEnt
 						' A nested insert is drawn with insert_mode True and inside its own push
 						' and pop, so its transform adds to this one.
-						A.CadDraw.InsertEntity.Draw(True)
+						CadDraw.InsertEntity.Draw(True)
 						Gl.glPopMatrix()
 
 				End Select
 			Next
 		End With
-		A.CadDraw.InInsert = False
+		CadDraw.InInsert = False
 	End Sub
 End Class
 End Namespace

@@ -42,7 +42,7 @@ Public Class cadMText
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
         ' Draw keeps showing the old position until regentext recompiles the list.
-        Ent.InsertPoint += A.CadDraw.MoveOffset
+        Ent.InsertPoint += CadDraw.MoveOffset
 
     End Sub
 

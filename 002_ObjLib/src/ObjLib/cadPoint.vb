@@ -18,7 +18,7 @@ Public Class cadPoint
 
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
-        Ent.Location += A.CadDraw.MoveOffset
+        Ent.Location += CadDraw.MoveOffset
 
     End Sub
     Public Overrides Sub CalcBoundingBox()

@@ -29,7 +29,7 @@ Public Class cadPolyline3D
         For Each v As Vertex3D In Ent.Vertices
 
 
-            v.Location += A.CadDraw.MoveOffset
+            v.Location += CadDraw.MoveOffset
         Next
 
     End Sub
@@ -109,7 +109,7 @@ Public Class cadPolyline3D
                 Dim pnext = acPoly.Vertices.Item(ip + 1)
 
 
-                A.CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
+                CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
 
 
 
@@ -121,7 +121,7 @@ Public Class cadPolyline3D
                 Dim pnext = acPoly.Vertices.Item(0)
 
 
-                A.CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
+                CadDraw.DrawLineType(New Vector(p.Location.X, p.Location.Y, 0.0), New Vector(pnext.Location.X, pnext.Location.Y, 0.0), acPoly.LineType, acPoly.LineTypeScale)
 
 
             End If
@@ -150,7 +150,7 @@ Public Class cadPolyline3D
         p3.X = centerPoint.X + h * XAxis.X
         p3.Y = centerPoint.Y + h * XAxis.Y
 
-        A.CadDraw.DrawArc3Points(New Vector(StartPoint.X, StartPoint.Y, 0.0), p3, New Vector(endPoint.X, endPoint.Y, 0.0))
+        CadDraw.DrawArc3Points(New Vector(StartPoint.X, StartPoint.Y, 0.0), p3, New Vector(endPoint.X, endPoint.Y, 0.0))
 
     End Sub
 

@@ -23,7 +23,7 @@ Public Class cadSolid : Inherits cadEntity
 
 
     Public Overrides Sub MoveEnd(ByVal dx As Double, ByVal dy As Double)
-        Dim dpoint As New CSMath.XYZ(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y, 0)
+        Dim dpoint As New CSMath.XYZ(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y, 0)
         Ent.FirstCorner += dpoint
         Ent.SecondCorner += dpoint
         Ent.ThirdCorner += dpoint

@@ -76,7 +76,7 @@ Public Class cadText
 
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
-        Ent.InsertPoint += A.CadDraw.MoveOffset
+        Ent.InsertPoint += CadDraw.MoveOffset
 
 
     End Sub

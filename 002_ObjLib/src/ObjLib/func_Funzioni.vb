@@ -6,7 +6,7 @@ Imports System.Drawing
 Imports Tao.OpenGl
 Imports CSMath
 
-Namespace A
+Namespace ObjLib
 Module CadDraw
 
     ''' <summary>
@@ -263,8 +263,8 @@ Public Class cadLine : Inherits cadEntity 'acadline class'
     Public Overrides Sub MoveEnd(ByVal dx As Double, ByVal dy As Double)
 
         ' Both points move by CadDraw.MoveOffset, including its Z.
-        Ent.StartPoint += A.CadDraw.MoveOffset
-        Ent.EndPoint += A.CadDraw.MoveOffset
+        Ent.StartPoint += CadDraw.MoveOffset
+        Ent.EndPoint += CadDraw.MoveOffset
     End Sub
 
     Public Overrides Sub CalcBoundingBox()
@@ -287,7 +287,7 @@ Public Class cadLine : Inherits cadEntity 'acadline class'
             Gl.glEnd()
             Exit Sub
         End If
-        A.CadDraw.DrawLineType(New Vector(Ent.StartPoint.X, Ent.StartPoint.Y), New Vector(Ent.EndPoint.X, Ent.EndPoint.Y), Ent.LineType, Ent.LineTypeScale)
+        CadDraw.DrawLineType(New Vector(Ent.StartPoint.X, Ent.StartPoint.Y), New Vector(Ent.EndPoint.X, Ent.EndPoint.Y), Ent.LineType, Ent.LineTypeScale)
 
     End Sub
 
@@ -307,7 +307,7 @@ Public Class cadLwPolyline : Inherits cadEntity 'acadline class'
 
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
         ' Only X and Y of MoveOffset apply to these 2D vertices.
-        Dim basePt As New CSMath.XY(A.CadDraw.MoveOffset.X, A.CadDraw.MoveOffset.Y)
+        Dim basePt As New CSMath.XY(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y)
         For Each vertex In Ent.Vertices
             vertex.Location += basePt
         Next
@@ -405,13 +405,13 @@ Public Class cadLwPolyline : Inherits cadEntity 'acadline class'
                 For i As Integer = 0 To .Vertices.Count - 2
                     Dim P1 As CSMath.XY = .Vertices(i).Location
                     Dim p2 As CSMath.XY = .Vertices(i + 1).Location
-                    A.CadDraw.DrawLineType(New Vector(P1.X, P1.Y), New Vector(p2.X, p2.Y), .LineType, .LineTypeScale)
+                    CadDraw.DrawLineType(New Vector(P1.X, P1.Y), New Vector(p2.X, p2.Y), .LineType, .LineTypeScale)
                 Next
 
                 If .Flags.HasFlag(Global.ACadSharp.Entities.LwPolylineFlags.Closed) Then
                     Dim P1 As CSMath.XY = .Vertices(.Vertices.Count - 1).Location
                     Dim p2 As CSMath.XY = .Vertices(0).Location
-                    A.CadDraw.DrawLineType(New Vector(P1.X, P1.Y), New Vector(p2.X, p2.Y), .LineType, .LineTypeScale)
+                    CadDraw.DrawLineType(New Vector(P1.X, P1.Y), New Vector(p2.X, p2.Y), .LineType, .LineTypeScale)
                 End If
 
             End If
@@ -437,7 +437,7 @@ Public Class cadLwPolyline : Inherits cadEntity 'acadline class'
         intrmMidPt.X = midPt.X + distToMidpt * perpVector.X
         intrmMidPt.Y = midPt.Y + distToMidpt * perpVector.Y
 
-        A.CadDraw.DrawArc3Points(New Vector(vertex1.Location.X, vertex1.Location.Y, 0), intrmMidPt, New Vector(vertex2.Location.X, vertex2.Location.Y, 0))
+        CadDraw.DrawArc3Points(New Vector(vertex1.Location.X, vertex1.Location.Y, 0), intrmMidPt, New Vector(vertex2.Location.X, vertex2.Location.Y, 0))
 
     End Sub
 
