@@ -1,5 +1,5 @@
 // Stand-in for CSMath (shipped with ACadSharp; the real one is not served by any registry),
-// written from the callers in 002_ObjLib: XY and XYZ values with the operators they use.
+// written from the callers in ObjLib: XY and XYZ values with the operators they use.
 using System;
 
 namespace CSMath

@@ -1,5 +1,5 @@
 // Stand-in for ACadSharp (the real one is not served by any registry), written from the callers
-// in 002_ObjLib: the document, its header, colours and the enums the callers compare with.
+// in ObjLib: the document, its header, colours and the enums the callers compare with.
 using System;
 using System.Collections.Generic;
 using ACadSharp.Blocks;

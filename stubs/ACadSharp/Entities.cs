@@ -1,5 +1,5 @@
 // Stand-in for ACadSharp (the real one is not served by any registry), written from the callers
-// in 002_ObjLib: the entity kinds the viewer draws. Angles are in radians.
+// in ObjLib: the entity kinds the viewer draws. Angles are in radians.
 using System.Collections.Generic;
 using ACadSharp.Tables;
 using CSMath;

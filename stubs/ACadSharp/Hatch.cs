@@ -1,5 +1,5 @@
 // Stand-in for ACadSharp (the real one is not served by any registry), written from the callers
-// in 002_ObjLib: HATCH with its boundary paths. Angles are in radians.
+// in ObjLib: HATCH with its boundary paths. Angles are in radians.
 using System;
 using System.Collections.Generic;
 using CSMath;

@@ -1,5 +1,5 @@
 // Stand-in for ACadSharp (the real one is not served by any registry), written from the callers
-// in 002_ObjLib: the table records (layers, line types, text styles, viewports, blocks).
+// in ObjLib: the table records (layers, line types, text styles, viewports, blocks).
 using System.Collections.Generic;
 using ACadSharp.Entities;
 using CSMath;

@@ -1,5 +1,5 @@
 // Stand-in for ACadSharp (the real one is not served by any registry), written from the callers
-// in 002_ObjLib. A DWG decoder would outgrow every caller, so this DwgReader reads the drawing
+// in ObjLib. A DWG decoder would outgrow every caller, so this DwgReader reads the drawing
 // from its DXF text form: lines in pairs, a group code and then its value.
 using System;
 using System.Collections.Generic;
