@@ -664,8 +664,8 @@ Public Class KanalEnt
         Dim i6 As Vector = (i3 + i4) / 2
 
         ' hole filling
-        arrow(New Vector(i1.X, i1.Y), New Vector(i5.X - 2, i2.Y), New Vector(i5.X - 2, i3.Y), New Vector(i4.X, i4.Y))
-        arrow(New Vector(i5.X + 2, i1.Y), New Vector(i2.X, i2.Y), New Vector(i2.X, i3.Y), New Vector(i5.X + 2, i3.Y))
+        FilledQuad(New Vector(i1.X, i1.Y), New Vector(i5.X - 2, i2.Y), New Vector(i5.X - 2, i3.Y), New Vector(i4.X, i4.Y))
+        FilledQuad(New Vector(i5.X + 2, i1.Y), New Vector(i2.X, i2.Y), New Vector(i2.X, i3.Y), New Vector(i5.X + 2, i3.Y))
 
         Line(New Vector(i1.X, TumHatYukseklik + ((kablosari_tumhat_yukseklik / 2)) + 20), New Vector(i2.X, TumHatYukseklik + ((kablosari_tumhat_yukseklik / 2)) + 20))
         Line(New Vector(r1_2.X + 6.2, TumHatYukseklik + ((kablosari_tumhat_yukseklik / 2)) + 20), New Vector(r1_2.X + 17, TumHatYukseklik + ((kablosari_tumhat_yukseklik / 2)) + 20))
@@ -719,15 +719,15 @@ Public Class KanalEnt
     ''' Draws to GL normally. In explode mode it creates a Line entity offset by Origin only, so the
     ''' rotation and scale set in Draw are not applied to it.
     ''' </summary>
-    Private Sub Line(b As Vector, c As Vector)
+    Private Sub Line(startPt As Vector, endPt As Vector)
         If explodeMode = False Then
             Gl.glBegin(Gl.GL_LINES)
-            Gl.glVertex2d(b.X, b.Y)
-            Gl.glVertex2d(c.X, c.Y)
+            Gl.glVertex2d(startPt.X, startPt.Y)
+            Gl.glVertex2d(endPt.X, endPt.Y)
             Gl.glEnd()
         Else
             Dim clines As CizgiTipi = cizgi_kapali_akt
-            Dim s As New Line((b + Origin), (c + Origin), 0, GetGlID,
+            Dim s As New Line((startPt + Origin), (endPt + Origin), 0, GetGlID,
                                 _Layer, _Color, clines, _LineWeight)
             ' Line types with segments get a line type scale of 0.2 on created entities.
             If clines.segments.Count > 0 Then s.LinetypeScale = 0.2
@@ -735,21 +735,20 @@ Public Class KanalEnt
             s.regen()
         End If
     End Sub
-    ' Cicle line
-    Private Sub Line(b As Vector, radye As Double, end_ As Double)
+    Private Sub CircleOutline(center As Vector, radius As Double, angleStep As Double)
         If explodeMode = False Then
             Gl.glBegin(Gl.GL_LINE_LOOP)
             ' The step is in radians: 0.1 gives 63 vertices from 0 to 6.2, and LINE_LOOP closes
             ' back to the first.
-            For i As Double = 0 To 2 * Math.PI Step end_
-                Dim points As New Vector(b.X + radye * System.Math.Cos(i), b.Y + radye * System.Math.Sin(i))
+            For i As Double = 0 To 2 * Math.PI Step angleStep
+                Dim points As New Vector(center.X + radius * System.Math.Cos(i), center.Y + radius * System.Math.Sin(i))
                 Gl.glVertex2d(points.X, points.Y)
             Next
             Gl.glEnd()
         Else
             Dim vertiskler As New List(Of PolylineVertex)
-            For i As Double = 0 To 2 * Math.PI Step end_
-                Dim points As New Vector(b.X + radye * System.Math.Cos(i), b.Y + radye * System.Math.Sin(i))
+            For i As Double = 0 To 2 * Math.PI Step angleStep
+                Dim points As New Vector(center.X + radius * System.Math.Cos(i), center.Y + radius * System.Math.Sin(i))
                 Dim v As New PolylineVertex
                 v.Location = points + Origin
                 vertiskler.Add(v)
@@ -764,19 +763,18 @@ Public Class KanalEnt
         End If
 
     End Sub
-    ' Cicle Fill
-    Private Sub arrow(b As Vector, radye As Double, end_ As Double)
+    Private Sub FilledCircle(center As Vector, radius As Double, angleStep As Double)
         If explodeMode = False Then
             Gl.glBegin(Gl.GL_POLYGON)
-            For i As Double = 0 To 2 * Math.PI Step end_
-                Dim points As New Vector(b.X + radye * System.Math.Cos(i), b.Y + radye * System.Math.Sin(i))
+            For i As Double = 0 To 2 * Math.PI Step angleStep
+                Dim points As New Vector(center.X + radius * System.Math.Cos(i), center.Y + radius * System.Math.Sin(i))
                 Gl.glVertex2d(points.X, points.Y)
             Next
             Gl.glEnd()
         Else
             Dim vertiskler As New List(Of PolylineVertex)
-            For i As Double = 0 To 2 * Math.PI Step end_
-                Dim points As New Vector(b.X + radye * System.Math.Cos(i), b.Y + radye * System.Math.Sin(i))
+            For i As Double = 0 To 2 * Math.PI Step angleStep
+                Dim points As New Vector(center.X + radius * System.Math.Cos(i), center.Y + radius * System.Math.Sin(i))
                 Dim v As New PolylineVertex
                 v.Location = points + Origin
                 vertiskler.Add(v)
@@ -793,28 +791,27 @@ Public Class KanalEnt
 
     End Sub
 
-    ' Quad Fill
-    Private Sub arrow(b As Vector, c As Vector, d As Vector, e As Vector)
+    Private Sub FilledQuad(p1 As Vector, p2 As Vector, p3 As Vector, p4 As Vector)
         If explodeMode = False Then
             Gl.glBegin(Gl.GL_POLYGON)
-            Gl.glVertex2d(b.X, b.Y)
-            Gl.glVertex2d(c.X, c.Y)
-            Gl.glVertex2d(d.X, d.Y)
-            Gl.glVertex2d(e.X, e.Y)
+            Gl.glVertex2d(p1.X, p1.Y)
+            Gl.glVertex2d(p2.X, p2.Y)
+            Gl.glVertex2d(p3.X, p3.Y)
+            Gl.glVertex2d(p4.X, p4.Y)
             Gl.glEnd()
         Else
             Dim vertiskler As New List(Of PolylineVertex)
             Dim v As New PolylineVertex
-            v.Location = b + Origin
+            v.Location = p1 + Origin
             vertiskler.Add(v)
             v = New PolylineVertex
-            v.Location = c + Origin
+            v.Location = p2 + Origin
             vertiskler.Add(v)
             v = New PolylineVertex
-            v.Location = d + Origin
+            v.Location = p3 + Origin
             vertiskler.Add(v)
             v = New PolylineVertex
-            v.Location = e + Origin
+            v.Location = p4 + Origin
             vertiskler.Add(v)
             Dim clines As CizgiTipi = cizgi_kapali_akt
             Dim s As New PolyLineObj(0, GetGlID, vertiskler.ToArray, True,
@@ -829,23 +826,23 @@ Public Class KanalEnt
     End Sub
 
     ' Triangle
-    Private Sub arrow(b As Vector, c As Vector, d As Vector)
+    Private Sub arrow(tip As Vector, corner1 As Vector, corner2 As Vector)
         If explodeMode = False Then
             Gl.glBegin(Gl.GL_TRIANGLES)
-            Gl.glVertex3d(b.X, b.Y, b.Z)
-            Gl.glVertex3d(c.X, c.Y, c.Z)
-            Gl.glVertex3d(d.X, d.Y, d.Z)
+            Gl.glVertex3d(tip.X, tip.Y, tip.Z)
+            Gl.glVertex3d(corner1.X, corner1.Y, corner1.Z)
+            Gl.glVertex3d(corner2.X, corner2.Y, corner2.Z)
             Gl.glEnd()
         Else
             Dim vertiskler As New List(Of PolylineVertex)
             Dim v As New PolylineVertex
-            v.Location = b + Origin
+            v.Location = tip + Origin
             vertiskler.Add(v)
             v = New PolylineVertex
-            v.Location = c + Origin
+            v.Location = corner1 + Origin
             vertiskler.Add(v)
             v = New PolylineVertex
-            v.Location = d + Origin
+            v.Location = corner2 + Origin
             vertiskler.Add(v)
             Dim clines As CizgiTipi = cizgi_kapali_akt
             Dim s As New PolyLineObj(0, GetGlID, vertiskler.ToArray, True,
@@ -863,21 +860,21 @@ Public Class KanalEnt
     ''' Screen text goes through the shared TextObj, so the width factor of 0.6 for these labels is
     ''' put back to 1 afterwards. Height, text, origin and angle stay as last set.
     ''' </summary>
-    Private Sub Drawstring(b As Vector, c As String, d As Double, Optional e As Double = 0)
+    Private Sub Drawstring(position As Vector, text As String, height As Double, Optional rotation As Double = 0)
         If explodeMode = False Then
 
-            TextObj.Height = d
-            TextObj.textStr = c
-            TextObj.Origin = b
+            TextObj.Height = height
+            TextObj.textStr = text
+            TextObj.Origin = position
             TextObj.WidthFactor = 0.6
-            TextObj.Angle = New Vector(0, 0, e)
+            TextObj.Angle = New Vector(0, 0, rotation)
             TextObj.drawalt()
             TextObj.WidthFactor = 1
         Else
             Dim clines As CizgiTipi = cizgi_kapali_akt
             TextObj._Layer = _Layer
-            Dim s As New TextObj(b + Origin, 0, GetGlID, _Layer, _Color,
-                                clines, _LineWeight, TextObj.TextStyle, d, c, New Vector(0, 0, e), False)
+            Dim s As New TextObj(position + Origin, 0, GetGlID, _Layer, _Color,
+                                clines, _LineWeight, TextObj.TextStyle, height, text, New Vector(0, 0, rotation), False)
             s.BBoxupdate()
             s.regen()
         End If
@@ -885,11 +882,11 @@ Public Class KanalEnt
     End Sub
     ''' <summary>
     ''' Lays out one cable entry as kabloadet groups of satirsayisi cables each, starting at cx, and
-    ''' returns the x of the last cable centre. With noran set nothing is drawn or counted and the
-    ''' fields stay untouched, which is how GetGenislik measures without drawing. tumhatasp needs at
-    ''' least seven parts because indexes 2 and 6 are read.
+    ''' returns the x of the last cable centre. With measureOnly set nothing is drawn or counted and
+    ''' the fields stay untouched, which is how GetGenislik measures without drawing. tumhatasp needs
+    ''' at least seven parts because indexes 2 and 6 are read.
     ''' </summary>
-    Private Function kabloolustur(cx As Double, cy As Double, tumhatasp As String(), kablodiameter As Double, noran As Boolean, trafogrubu As Boolean) As Double
+    Private Function kabloolustur(cx As Double, cy As Double, tumhatasp As String(), kablodiameter As Double, measureOnly As Boolean, trafogrubu As Boolean) As Double
         Dim tumhatyuksekligi As Double = cy + kablodiameter / 2
 
         Dim kabloadet As Integer = tumhatasp(6)
@@ -900,12 +897,12 @@ Public Class KanalEnt
         If satirsayisi = 0 Then satirsayisi = 1
         For al As Integer = 0 To kabloadet - 1 Step 1
             For bl As Integer = 0 To satirsayisi - 1 Step 1
-                If Not noran Then
+                If Not measureOnly Then
                     ' Z holds the radius, not a height. The dimension code reads X - Z and X + Z
                     ' as the cable's left and right edges.
                     kokpoints.Add(New Vector(cx, tumhatyuksekligi, (kablodiameter / 2)))
 
-                    Line(New Vector(cx, tumhatyuksekligi), kablodiameter / 2, 0.1)
+                    CircleOutline(New Vector(cx, tumhatyuksekligi), kablodiameter / 2, 0.1)
 
                     KabloSayAdedi += 1
 
@@ -914,14 +911,14 @@ Public Class KanalEnt
 
                         ' The pipe centre sits at cy plus its own radius, so its bottom rests on
                         ' the baseline cy, the same as the cable above it.
-                        Line(New Vector(cx, cy + (boruyar / 2)), boruyar / 2, 0.1)
+                        CircleOutline(New Vector(cx, cy + (boruyar / 2)), boruyar / 2, 0.1)
                         BoruAdedi += 1
                     End If
                     ' A transformer group shows three filled circles of radius diameter/7, offset
                     ' by diameter/5 in a triangle, instead of one filled disc.
                     If Not trafogrubu Then
 
-                        arrow(New Vector(cx, tumhatyuksekligi), kablodiameter / 2, 0.1)
+                        FilledCircle(New Vector(cx, tumhatyuksekligi), kablodiameter / 2, 0.1)
                     Else
                         For z1 As Integer = 1 To 3 Step 1
                             Dim cx1 As Double = 0
@@ -937,7 +934,7 @@ Public Class KanalEnt
                                     cx1 = 0
                                     cy1 = kablodiameter / 5
                             End Select
-                            arrow(New Vector(cx + cx1, tumhatyuksekligi + cy1), kablodiameter / 7, 0.1)
+                            FilledCircle(New Vector(cx + cx1, tumhatyuksekligi + cy1), kablodiameter / 7, 0.1)
                         Next
                     End If
                 End If
@@ -963,11 +960,11 @@ Public Class KanalEnt
                 End If
             End If
         Next
-        If noran Then
+        If measureOnly Then
             Return cx
         Else
 
-            If Not noran Then
+            If Not measureOnly Then
                 ' Writes the last drawn cable's centre back to the field. drawalt uses that field
                 ' as its running x and adds half a diameter and a gap after this returns, so this
                 ' write must happen before those steps.
@@ -982,7 +979,7 @@ Public Class KanalEnt
     Public Function GetGenislik(gerilim As gerilimtip) As Double
 
 
-        Dim galier As Double = 0
+        Dim genislik As Double = 0
         For x = 0 To Kablolar.Count - 1
             Dim b = Kablolar.Item(x)
             Dim kablocapi = b.Split(";")(3) / 10
@@ -995,11 +992,11 @@ Public Class KanalEnt
                 End If
             End If
             If gerilim = gerilim Then
-                galier += kabloolustur(cx, cy, tumhatasp, kablocapi, True, tumhataVar)
+                genislik += kabloolustur(cx, cy, tumhatasp, kablocapi, True, tumhataVar)
             End If
 
         Next
-        Return galier
+        Return genislik
     End Function
     Public Overrides Sub BBoxupdate()
         BOundingBox.X = Origin.X - KanalBoyut.X / 2
