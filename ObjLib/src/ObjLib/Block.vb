@@ -44,18 +44,18 @@ Public Class Block
 
         ' Each child is cloned and given its own GCHandle, so the copy shares no entity instances
         ' with the source.
-        For Each ohandle2 As IntPtr In Me.Objects
-            Dim obj2 As Entity = CType(GCHandle.FromIntPtr(ohandle2).Target, Entity)
-            Dim obj1 As Entity = Nothing
-            obj2.Clone(obj1)
+        For Each childHandle As IntPtr In Me.Objects
+            Dim child As Entity = CType(GCHandle.FromIntPtr(childHandle).Target, Entity)
+            Dim copy As Entity = Nothing
+            child.Clone(copy)
             Dim gch As New GCHandle()
 
-            gch = GCHandle.Alloc(obj1)
-            obj1.Handle = GCHandle.ToIntPtr(gch)
-            ' The handle is owned through obj1.Handle and is not released in this method.
+            gch = GCHandle.Alloc(copy)
+            copy.Handle = GCHandle.ToIntPtr(gch)
+            ' The handle is owned through copy.Handle and is not released in this method.
             gch = Nothing
 
-            bloktemp.Objects.Add(obj1.Handle)
+            bloktemp.Objects.Add(copy.Handle)
         Next
 
         Return bloktemp
@@ -76,43 +76,43 @@ Public Class Block
 
     Public Sub drawalt(Optional ByVal colorVar As Integer = 0)
 
-        Dim image1 As Images
-        Dim Objectins As BlockInsert
+        Dim image As Images
+        Dim nestedInsert As BlockInsert
 
-        For Each ohandle2 As IntPtr In Me.Objects
-            Dim obj1 As Entity
-            Dim gch2 As GCHandle
-            gch2 = GCHandle.FromIntPtr(ohandle2)
-            obj1 = CType(gch2.Target, Entity)
+        For Each childHandle As IntPtr In Me.Objects
+            Dim child As Entity
+            Dim gch As GCHandle
+            gch = GCHandle.FromIntPtr(childHandle)
+            child = CType(gch.Target, Entity)
 
             ' Inserts set ID to 1 only while their nested content draws, then back to 0.
-            obj1.ID = 0
+            child.ID = 0
 
-            If obj1.Type = EntTypeEnum.InstalledImage Then
-                image1 = CType(obj1, Images)
-                Dim result1 As InstalledImageStructure
+            If child.Type = EntTypeEnum.InstalledImage Then
+                image = CType(child, Images)
+                Dim installedImage As InstalledImageStructure
                 Dim i As Integer
                 Gl.glPushMatrix()
-                Gl.glTranslated(image1._origin.X, image1._origin.Y, 0)
-                Gl.glRotated(image1._Rotation, 0, 0, 1)
+                Gl.glTranslated(image._origin.X, image._origin.Y, 0)
+                Gl.glRotated(image._Rotation, 0, 0, 1)
                 Gl.glEnable(Gl.GL_ALPHA_TEST)
-                If image1._ImageName Is Nothing = False Then
-                    If ActiveDocHost.ActiveDoc1.GetInstalledImageIndex(image1._ImageName) Then
-                        result1 = ActiveDocHost.ActiveDoc1.GetInstalledImage(image1._ImageName)
+                If image._ImageName Is Nothing = False Then
+                    If ActiveDocHost.ActiveDoc1.GetInstalledImageIndex(image._ImageName) Then
+                        installedImage = ActiveDocHost.ActiveDoc1.GetInstalledImage(image._ImageName)
 
                         ' Map images are tinted with mapcoloralpha only outside colour-drawing
                         ' mode.
-                        If result1.MapImage And ActiveDocHost.ColorDrawing = False Then
+                        If installedImage.MapImage And ActiveDocHost.ColorDrawing = False Then
                             Gl.glColor4f(1, 1, 1, ActiveDocHost.mapcoloralpha)
                         End If
                         Gl.glEnable(Gl.GL_TEXTURE_2D)
-                        Gl.glBindTexture(Gl.GL_TEXTURE_2D, result1.ID)
+                        Gl.glBindTexture(Gl.GL_TEXTURE_2D, installedImage.ID)
                         Gl.glBegin(Gl.GL_POLYGON)
                         ' TextCoordinate needs at least as many entries as Points. A coordinate of
                         ' 0.5 with a scale of 2 becomes 1.0.
-                        For i = 0 To (image1.Points.Count() - 1)
-                            Gl.glTexCoord2f(CSng(image1.TextCoordinate(i).X * image1.ImageScaleX), CSng(image1.TextCoordinate(i).Y * image1.ImageScaley))
-                            Gl.glVertex3f(CSng(image1.Points(i).X), CSng(image1.Points(i).Y), 0)
+                        For i = 0 To (image.Points.Count() - 1)
+                            Gl.glTexCoord2f(CSng(image.TextCoordinate(i).X * image.ImageScaleX), CSng(image.TextCoordinate(i).Y * image.ImageScaley))
+                            Gl.glVertex3f(CSng(image.Points(i).X), CSng(image.Points(i).Y), 0)
                         Next
                         Gl.glEnd()
 
@@ -121,34 +121,34 @@ Public Class Block
                 End If
                 Gl.glDisable(Gl.GL_ALPHA_TEST)
                 Gl.glPopMatrix()
-            ElseIf obj1.Type = EntTypeEnum.Ins Then
-                Objectins = CType(obj1, BlockInsert)
-                Objectins.ID = 1
+            ElseIf child.Type = EntTypeEnum.Ins Then
+                nestedInsert = CType(child, BlockInsert)
+                nestedInsert.ID = 1
                 ' Translate, rotate, scale: content is scaled first, then rotated by Angle.Z
                 ' degrees, then moved to Origin.
                 Gl.glPushMatrix()
-                Gl.glTranslated(Objectins.Origin.X, Objectins.Origin.Y, Objectins.Origin.Z)
-                If Objectins.Angle.Z <> 0 Then
-                    Gl.glRotated(Objectins.Angle.Z, 0, 0, 1)
+                Gl.glTranslated(nestedInsert.Origin.X, nestedInsert.Origin.Y, nestedInsert.Origin.Z)
+                If nestedInsert.Angle.Z <> 0 Then
+                    Gl.glRotated(nestedInsert.Angle.Z, 0, 0, 1)
                 End If
                 ' A Z scale of 1 keeps nested content flat.
-                Gl.glScalef(CSng(Objectins.Scale.X), CSng(Objectins.Scale.Y), CSng(1))
-                Objectins.drawalt()
+                Gl.glScalef(CSng(nestedInsert.Scale.X), CSng(nestedInsert.Scale.Y), 1)
+                nestedInsert.drawalt()
                 Gl.glPopMatrix()
-                Objectins.ID = 0
-            ElseIf obj1.Type = EntTypeEnum.MText AndAlso CType(obj1, TextObj).AttributeName <> "" Then
+                nestedInsert.ID = 0
+            ElseIf child.Type = EntTypeEnum.MText AndAlso CType(child, TextObj).AttributeName <> "" Then
                 ' Attribute texts are skipped; other texts are drawn as the other entities below.
                 Continue For
-            ElseIf obj1.Type = EntTypeEnum.Polyline Then
-                Dim curve1 As PolyLineObj = CType(obj1, PolyLineObj)
+            ElseIf child.Type = EntTypeEnum.Polyline Then
+                Dim polyline As PolyLineObj = CType(child, PolyLineObj)
                 Gl.glPushMatrix()
                 ' The fill is drawn first so an optional border lies on top.
-                If Not curve1._Filled Then
-                    curve1.drawalt()
+                If Not polyline._Filled Then
+                    polyline.drawalt()
                 Else
-                    curve1.Drawaltfilled()
-                    If curve1._Border Then
-                        curve1.drawalt()
+                    polyline.Drawaltfilled()
+                    If polyline._Border Then
+                        polyline.drawalt()
                     End If
                 End If
                 Gl.glPopMatrix()
@@ -159,7 +159,7 @@ Public Class Block
                 Dim previusdrawing As Boolean = ActiveDocHost.ColorDrawing
                 ActiveDocHost.ColorDrawing = True
                 Gl.glPushMatrix()
-                obj1.drawalt()
+                child.drawalt()
                 Gl.glPopMatrix()
                 ActiveDocHost.ColorDrawing = previusdrawing
             End If
@@ -168,20 +168,20 @@ Public Class Block
     End Sub
 
     Public Sub Print(ByVal Gr As System.Drawing.Graphics, ByVal pen1 As System.Drawing.Pen, ByVal Panpt As Vector, ByVal scale1 As Vector)
-        For Each ohandle2 As IntPtr In Me.Objects
+        For Each childHandle As IntPtr In Me.Objects
 
-            Dim gch2 As GCHandle
-            gch2 = GCHandle.FromIntPtr(ohandle2)
-            Dim obj1 As Entity = DirectCast(gch2.Target, Entity)
-            If obj1.Type = EntTypeEnum.Polyline Then
-                Dim polylinea As PolyLineObj = DirectCast(obj1, PolyLineObj)
+            Dim gch As GCHandle
+            gch = GCHandle.FromIntPtr(childHandle)
+            Dim child As Entity = DirectCast(gch.Target, Entity)
+            If child.Type = EntTypeEnum.Polyline Then
+                Dim polyline As PolyLineObj = DirectCast(child, PolyLineObj)
                 ' The pen colour permanently replaces the stored fill colour.
-                If polylinea.Filled Then
-                    polylinea._Fillcolor = New AciColor(pen1.Color.R, pen1.Color.G, pen1.Color.B)
+                If polyline.Filled Then
+                    polyline._Fillcolor = New AciColor(pen1.Color.R, pen1.Color.G, pen1.Color.B)
                 End If
 
             End If
-            obj1.Print(Gr, pen1, New Vector(0, 0, 0), scale1)
+            child.Print(Gr, pen1, New Vector(0, 0, 0), scale1)
         Next
     End Sub
 
@@ -203,22 +203,22 @@ Public Class Block
             bbmax.Y = -100000000000
             ' An exception ends the scan, and sizes are still computed from what was gathered.
             Try
-                For Each ohandle2 As IntPtr In Objects
+                For Each childHandle As IntPtr In Objects
 
-                    Dim gch2 As GCHandle
-                    gch2 = GCHandle.FromIntPtr(ohandle2)
-                    Dim obj1 As Entity = CType(gch2.Target, Entity)
-                    If obj1.Type = EntTypeEnum.MText Then
+                    Dim gch As GCHandle
+                    gch = GCHandle.FromIntPtr(childHandle)
+                    Dim child As Entity = CType(gch.Target, Entity)
+                    If child.Type = EntTypeEnum.MText Then
                         Continue For
                     End If
 
                     Dim tlx, tly, brx, bry As Double
                     ' An entity box at (10,5) sized 4x2 with Origin (10,0) gives corners (0,5) and
                     ' (4,7).
-                    bbmin = New Vector(obj1.BOundingBox.X, obj1.BOundingBox.Y, 0) - Origin
+                    bbmin = New Vector(child.BOundingBox.X, child.BOundingBox.Y, 0) - Origin
                     Dim bbentmax As New Vector
-                    bbentmax.X = obj1.BOundingBox.X + obj1.BOundingBox.Width - Origin.X
-                    bbentmax.Y = obj1.BOundingBox.Y + obj1.BOundingBox.Height - Origin.Y
+                    bbentmax.X = child.BOundingBox.X + child.BOundingBox.Width - Origin.X
+                    bbentmax.Y = child.BOundingBox.Y + child.BOundingBox.Height - Origin.Y
                     tlx = bbmin.X
                     tly = bbmin.Y
                     brx = bbentmax.X
