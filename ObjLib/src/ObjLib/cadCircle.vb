@@ -39,7 +39,6 @@ Public Class cadCircle
 			If .LineType.Segments.Count = 0 Then
 			' solid line........................................................
 				Gl.glBegin(Gl.GL_LINE_STRIP)
-				' variant b
 				step_alfa = 0.15707963267948966
 				' A step of about 0.157 rad gives roughly 40 chords per full turn.
 				For alfa As Double = 0 To 2 * Math.PI Step step_alfa
@@ -59,14 +58,13 @@ Public Class cadCircle
 						' draw solid
 						Dim _step_alfa As Double = 0.15707963267948966
 						Gl.glBegin(Gl.GL_LINE_STRIP)
-						' variant c
 						For _alfa As Double = 0 To 2 * Math.PI Step _step_alfa
 							Gl.glVertex2f(.Center.X + .Radius * Math.Cos(_alfa), .Center.Y + .Radius * Math.Sin(_alfa))
 						Next
 						Gl.glEnd()
 						Exit Sub
 					End If
-					CadDraw.DrawLineType(New Vector(p1.X, p1.Y, 0), New Vector(p2.X, p2.Y, 0), .LineType, .LineTypeScale)
+					CadDraw.DrawLineType(p1, p2, .LineType, .LineTypeScale)
 				Next
 			End If
 		End With

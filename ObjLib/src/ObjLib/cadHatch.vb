@@ -47,13 +47,13 @@ Public Class cadHatch
 						Case Hatch.BoundaryPath.EdgeType.Line
 							Dim edgel As Hatch.BoundaryPath.Line = Path.Edges(i)
 							Dim l1 As Hatch.BoundaryPath.Line = New Hatch.BoundaryPath.Line
-							l1.Start = edgel.Start + New XY(MoveXY.X, MoveXY.Y)
-							l1.End = edgel.End + New XY(MoveXY.X, MoveXY.Y)
+							l1.Start = edgel.Start + MoveXY
+							l1.End = edgel.End + MoveXY
 							Path.Edges(i) = l1
 						Case Hatch.BoundaryPath.EdgeType.CircularArc
 							Dim edgea As Hatch.BoundaryPath.Arc = Path.Edges(i)
 							Dim a1 As New Hatch.BoundaryPath.Arc
-							a1.Center = edgea.Center + New XY(MoveXY.X, MoveXY.Y)
+							a1.Center = edgea.Center + MoveXY
 							a1.Radius = edgea.Radius
 							a1.StartAngle = edgea.StartAngle
 							a1.EndAngle = edgea.EndAngle

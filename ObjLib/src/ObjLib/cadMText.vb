@@ -25,9 +25,9 @@ Public Class cadMText
 
 
         ' This also sets the style of the shared ActiveDocHost.TextObj, which cadText uses for drawing.
-        Dim os = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
-        ActiveDocHost.TextObj.TextStyle = os
-        At.TextStyle = os
+        Dim defaultStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(amd.amu.Ge)
+        ActiveDocHost.TextObj.TextStyle = defaultStyle
+        mtextDrawer.TextStyle = defaultStyle
 
         ' The list id must exist before regentext compiles into it.
         myGLid = ActiveDocHost.GetGlID()
@@ -37,7 +37,7 @@ Public Class cadMText
 
     End Sub
     Dim myGLid As Integer
-    Dim At As New ObjLib.Mtext
+    Dim mtextDrawer As New ObjLib.Mtext
 
     Public Overrides Sub MoveEnd(dx As Double, dy As Double)
 
@@ -75,24 +75,24 @@ Public Class cadMText
         With Ent
             If .Height * ActiveDocHost.scaleFactor > 10 Then
 
-                With At
+                With mtextDrawer
 
 
 
                     ' A style is looked up only when none is set or its name differs from the
                     ' entity's style.
-                    If At.TextStyle Is Nothing Then
+                    If mtextDrawer.TextStyle Is Nothing Then
 
                         If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
-                            At.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
+                            mtextDrawer.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
-                            At.TextStyle = txtStyle
+                            mtextDrawer.TextStyle = txtStyle
                         End If
-                    ElseIf At.TextStyle.Name <> Ent.Style.Name Then
+                    ElseIf mtextDrawer.TextStyle.Name <> Ent.Style.Name Then
                         If CallByName(CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get), amd.amu.qj, CallType.Get, Ent.Style.Name) Then
-                            At.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
+                            mtextDrawer.TextStyle = CallByName(ActiveDocHost.ActiveDoc1, amd.amu.Cj, CallType.Get).GetTextStyle(Ent.Style.Name)
                         Else
-                            At.TextStyle = txtStyle
+                            mtextDrawer.TextStyle = txtStyle
                         End If
 
                     End If
