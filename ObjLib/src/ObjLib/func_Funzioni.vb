@@ -103,9 +103,8 @@ Module CadDraw
         ' The remainder up to endPt is drawn solid, so the line reaches endPt. Callers pass only
         ' linetypes that have segments, so segEnd has been set.
         If (current - segEnd).Lenght <> totalLength Then
-            Dim lastPoint As New ObjLib.Vector(endPt.X, endPt.Y)
             Gl.glVertex2f(CSng(segEnd.X), CSng(segEnd.Y))
-            Gl.glVertex2f(CSng(lastPoint.X), CSng(lastPoint.Y))
+            Gl.glVertex2f(CSng(endPt.X), CSng(endPt.Y))
         End If
 
         Gl.glEnd()
@@ -124,19 +123,18 @@ Module CadDraw
             Dim middleanglecircle As Double
             Dim angstep As Double
             Dim Vectorx As New ObjLib.Vector(1, 0, 0)
-            Dim Vectorxy As New ObjLib.Vector
             Dim startingangleVectorxy As New ObjLib.Vector
             Dim endingangleVectorxy As New ObjLib.Vector
             Dim middleangleVectorxy As New ObjLib.Vector
 
             ' Acos against the x axis only covers 0..π, so a negative Y is mirrored to 2π minus
             ' the angle. For example (0,-1) gives π/2 from Acos and is corrected to 3π/2.
-            Vectorxy = (pt1 - circlecenter).norm()
-            startinganglecircle = Acos(Vectorx.dot_product(Vectorx, Vectorxy))
-            If Vectorxy.Y < 0 Then startinganglecircle = 2 * PI - startinganglecircle
-            startingangleVectorxy = (pt3 - circlecenter).norm()
-            endinganglecircle = Acos(Vectorx.dot_product(Vectorx, startingangleVectorxy))
-            If startingangleVectorxy.Y < 0 Then endinganglecircle = 2 * PI - endinganglecircle
+            startingangleVectorxy = (pt1 - circlecenter).norm()
+            startinganglecircle = Acos(Vectorx.dot_product(Vectorx, startingangleVectorxy))
+            If startingangleVectorxy.Y < 0 Then startinganglecircle = 2 * PI - startinganglecircle
+            endingangleVectorxy = (pt3 - circlecenter).norm()
+            endinganglecircle = Acos(Vectorx.dot_product(Vectorx, endingangleVectorxy))
+            If endingangleVectorxy.Y < 0 Then endinganglecircle = 2 * PI - endinganglecircle
             middleangleVectorxy = (pt2 - circlecenter).norm()
             middleanglecircle = Acos(Vectorx.dot_product(Vectorx, middleangleVectorxy))
             If middleangleVectorxy.Y < 0 Then middleanglecircle = 2 * PI - middleanglecircle
@@ -162,12 +160,12 @@ Module CadDraw
             Dim stxs, stys As Double
             stxs = circlecenter.X + circleradius * Cos(startinganglecircle)
             stys = circlecenter.Y + circleradius * Sin(startinganglecircle)
-            ' Line1 and Line2 tell which end of the sweep pt1 sits at. The vertices then continue
-            ' from pt1 into the open strip.
-            Dim Line1 As Double = Sqrt((pt1.X - stxs) ^ 2 + (pt1.Y - stys) ^ 2)
+            ' distToStart and distToEnd tell which end of the sweep pt1 sits at. The vertices then
+            ' continue from pt1 into the open strip.
+            Dim distToStart As Double = Sqrt((pt1.X - stxs) ^ 2 + (pt1.Y - stys) ^ 2)
             stxs = circlecenter.X + circleradius * Cos(endinganglecircle)
             stys = circlecenter.Y + circleradius * Sin(endinganglecircle)
-            Dim Line2 As Double = Sqrt((pt1.X - stxs) ^ 2 + (pt1.Y - stys) ^ 2)
+            Dim distToEnd As Double = Sqrt((pt1.X - stxs) ^ 2 + (pt1.Y - stys) ^ 2)
 
             ' Unwraps the sweep so it runs upward. A start of 5.5 and an end of 0.5 becomes an end
             ' of about 6.78, a sweep of 1.28.
@@ -178,7 +176,7 @@ Module CadDraw
             ' vertices plus the exact end.
             angstep = Abs(startinganglecircle - endinganglecircle) / ObjLib.ActiveDocHost.segmentsayisi
             If angstep < 0.05 Then angstep = 0.1
-            If Line1 < Line2 Then
+            If distToStart < distToEnd Then
                 Dim startingpt As New ObjLib.Vector(0, 0, 0)
 
                 Dim s As Double = startinganglecircle
