@@ -90,9 +90,9 @@ Public Class cadPolyline3D
 
             If acPoly.IsClosed Then
 
-                If CType(acPoly.Vertices.Item(acPoly.Vertices.Count - 1), Vertex3D).Bulge = 0 Then
+                If acPoly.Vertices.Item(acPoly.Vertices.Count - 1).Bulge = 0 Then
 
-                    Gl.glVertex2f(CType(acPoly.Vertices.Item(0), Vertex3D).Location.X, CType(acPoly.Vertices.Item(0), Vertex3D).Location.Y)
+                    Gl.glVertex2f(acPoly.Vertices.Item(0).Location.X, acPoly.Vertices.Item(0).Location.Y)
                 End If
 
             End If
