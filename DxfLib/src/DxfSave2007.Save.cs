@@ -79,12 +79,7 @@ namespace DxfLib
                     {
                         GCHandle entityHandle = GCHandle.FromIntPtr(entityPointer);
                         Entity entity = (Entity)entityHandle.Target;
-                        bool counted = false;
                         if (SelectionOnly && entity.Selected)
-                        {
-                            counted = true;
-                        }
-                        if (counted)
                         {
                             selectedCount = checked(selectedCount + 1);
                         }
