@@ -4,7 +4,7 @@ Namespace ObjLib
 ''' <summary>
 ''' The state that ObjLib shares with the application that hosts it and with DxfLib. The host puts
 ''' its open document in ActiveDoc1 and its main form in ActiveMainform1; ObjLib reaches both only
-''' late-bound. Older ObjLib code named this module Class1 and GlListHelper.
+''' late-bound.
 ''' </summary>
 Public Module ActiveDocHost
     Public ActiveDoc1 As Object
@@ -24,19 +24,6 @@ Public Module ActiveDocHost
     Public colorActivedrawingcolor As New AciColor(7)
     Public clipregionvar As Boolean
     Private lastGlID As Integer
-
-    ''' <summary>
-    ''' The displacement of DwgShowClass.MoveEntities and the first viewport's centre. It is the
-    ''' value every MoveEnd reads as CadDraw.MoveOffset.
-    ''' </summary>
-    Public Property m As CSMath.XYZ
-        Get
-            Return CadDraw.MoveOffset
-        End Get
-        Set(value As CSMath.XYZ)
-            CadDraw.MoveOffset = value
-        End Set
-    End Property
 
     ''' <summary>A display-list id not handed out before.</summary>
     Public Function GetGlID() As Integer

@@ -31,11 +31,11 @@ Public Class DwgShowClass
         If FileDiag.FileName <> s49 Then
             open_file_name(FileDiag.FileName)
         End If
-        ' The shift uses m, the first viewport centre of the drawing just opened; a cancelled
-        ' dialog moves nothing.
+        ' The shift uses CadDraw.MoveOffset, the first viewport centre of the drawing just opened;
+        ' a cancelled dialog moves nothing.
         If MoveDwgToZero = True AndAlso FileDiag.FileName <> s49 Then
-            ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(m.X, m.Y, 0.0#)
-            MoveEntities(-m.X, -m.Y)
+            ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y, 0.0#)
+            MoveEntities(-CadDraw.MoveOffset.X, -CadDraw.MoveOffset.Y)
             ActiveDoc1.GetActiveLViewPort.SnapPoint() = New Vector(0, 0, 0)
         End If
     End Sub
@@ -61,11 +61,12 @@ Public Class DwgShowClass
         ltscale = doc.Header.LineTypeScale
         insunits = CInt(doc.Header.InsUnits)
 
-        ' Only the first viewport is used. No viewports leaves m and the view size as they were.
+        ' Only the first viewport is used. No viewports leaves CadDraw.MoveOffset and the view size
+        ' as they were.
         For Each vport In doc.VPorts
             Dim vpheight As Double = vport.ViewHeight
             Dim Vsize As Vector
-            m = New XYZ(vport.Center.X, vport.Center.Y, 0)
+            CadDraw.MoveOffset = New XYZ(vport.Center.X, vport.Center.Y, 0)
             Vsize = ActiveDoc1.GetActiveLViewPort.ViewSize
             ' Zoom is 1500 / (2 * ViewHeight); ViewHeight 300 gives 2.5. A ViewHeight of 0 gives
             ' positive infinity under Double division.
@@ -74,7 +75,7 @@ Public Class DwgShowClass
             ActiveDoc1.GetActiveLViewPort.ViewSize = Vsize
             Exit For
         Next
-        CenterDoc = New Vector(m.X, m.Y, 0)
+        CenterDoc = New Vector(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y, 0)
         For Each en As Entities.Entity In doc.Entities
             Select Case en.ObjectType
                 Case ACadSharp.ObjectType.LINE
@@ -184,14 +185,14 @@ Public Class DwgShowClass
     Shared Sub MoveEntities(ByVal Dx As Double, ByVal dy As Double)
         Dim newDoc As CadDocument = CType(ActiveDoc1.AcadDoc, CadDocument)
 
-        ' This overwrites m, which open_file_name set to the viewport centre.
-        m = New XYZ(Dx, dy, 0)
+        ' This overwrites CadDraw.MoveOffset, which open_file_name set to the viewport centre.
+        CadDraw.MoveOffset = New XYZ(Dx, dy, 0)
         For Each en As cadEntity In EntList
             en.MoveEnd(0, 0)
             ' Boxes move with the entities so the quadtree and visibility tests match the new
             ' positions; regen_quatree must run again afterwards.
-            en.BBox.X += m.X
-            en.BBox.Y += m.Y
+            en.BBox.X += CadDraw.MoveOffset.X
+            en.BBox.Y += CadDraw.MoveOffset.Y
             Select Case en.Entsharp.ObjectType
                 Case ACadSharp.ObjectType.MTEXT
                     CType(en, cadMText).regentext()
@@ -515,7 +516,7 @@ Public Class DwgShowClass
         For Each vport As VPort In ActiveDoc1.AcadDoc.VPorts
             Dim vpheight As Double = vport.ViewHeight
             Dim Vsize As Vector
-            m = New XYZ(vport.Center.X, vport.Center.Y, 0)
+            CadDraw.MoveOffset = New XYZ(vport.Center.X, vport.Center.Y, 0)
             Vsize = ActiveDoc1.GetActiveLViewPort.ViewSize
             Vsize.X = 1500.0# / (2 * vpheight)
             Vsize.Y = Vsize.X
@@ -525,7 +526,7 @@ Public Class DwgShowClass
             ActiveDoc1.GetActiveLViewPort.SnapPoint = New Vector(0, 0, 0)
             Exit For
         Next
-        CenterDoc = New Vector(m.X, m.Y, 0)
+        CenterDoc = New Vector(CadDraw.MoveOffset.X, CadDraw.MoveOffset.Y, 0)
 
     End Sub
 
