@@ -87,9 +87,9 @@ Public Class DwgShowClass
                     Dim l2p As New cadLwPolyline(l2pline)
                     l2p.CalcBoundingBox()
                 Case ACadSharp.ObjectType.POLYLINE_3D
-                    Dim l2pline As Polyline3D = CType(en, Polyline3D)
-                    Dim l2p As New cadPolyline3D(l2pline)
-                    l2p.CalcBoundingBox()
+                    Dim pline3D As Polyline3D = CType(en, Polyline3D)
+                    Dim p3D As New cadPolyline3D(pline3D)
+                    p3D.CalcBoundingBox()
                 Case ACadSharp.ObjectType.CIRCLE
                     Dim l As Circle = CType(en, Circle)
                     Dim cir As New cadCircle(l)
