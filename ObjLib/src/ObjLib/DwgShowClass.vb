@@ -169,8 +169,8 @@ Public Class DwgShowClass
         rootNode = Nothing
         ' RectangleF stores Single, so large coordinates lose precision beyond about 7 significant
         ' digits.
-        Dim ss As New RectangleF(x1, y1, x2 - x1, y2 - y1)
-        rootNode = New QuadNode(ss)
+        Dim bounds As New RectangleF(x1, y1, x2 - x1, y2 - y1)
+        rootNode = New QuadNode(bounds)
         Dim EntId As Integer
         ' The root starts with every index; BuildQuadTree then pushes them down.
         For EntId = 0 To EntList.Count - 1
@@ -210,32 +210,32 @@ Public Class DwgShowClass
             Return
         End If
 
-        Dim ss As RectangleF = pNode.Bounds
-        Dim hw As Single = ss.Width * 0.5!
-        Dim hh As Single = ss.Height * 0.5!
+        Dim bounds As RectangleF = pNode.Bounds
+        Dim hw As Single = bounds.Width * 0.5!
+        Dim hh As Single = bounds.Height * 0.5!
 
         If pNode.EntIdList.Count > MaxLinesPerNode Then
             ' Nodes under 10 units on either side are not split and keep their full id list even
             ' above MaxLinesPerNode.
-            If ss.Width < 10.0# Or ss.Height < 10.0# Then
+            If bounds.Width < 10.0# Or bounds.Height < 10.0# Then
                 Exit Sub
             End If
             ' A box more than twice as wide as high is cut into two vertical halves, not four.
             ' Example: 1000 x 300 has 1000 > 600, so it gives two 500 x 300 children.
-            If ss.Width > ss.Height * 2.0# Then
+            If bounds.Width > bounds.Height * 2.0# Then
                 pNode.Children = New List(Of QuadNode)()
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X, ss.Y, hw, 2.0# * hh)))
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X + hw, ss.Y, hw, 2.0# * hh)))
-            ElseIf ss.Height > ss.Width * 2.0# Then
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X, bounds.Y, hw, 2.0# * hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X + hw, bounds.Y, hw, 2.0# * hh)))
+            ElseIf bounds.Height > bounds.Width * 2.0# Then
                 pNode.Children = New List(Of QuadNode)()
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X, ss.Y, 2.0# * hw, hh)))
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X, ss.Y + hh, 2.0# * hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X, bounds.Y, 2.0# * hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X, bounds.Y + hh, 2.0# * hw, hh)))
             Else
                 pNode.Children = New List(Of QuadNode)()
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X, ss.Y, hw, hh)))
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X + hw, ss.Y, hw, hh)))
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X, ss.Y + hh, hw, hh)))
-                pNode.Children.Add(New QuadNode(New RectangleF(ss.X + hw, ss.Y + hh, hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X, bounds.Y, hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X + hw, bounds.Y, hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X, bounds.Y + hh, hw, hh)))
+                pNode.Children.Add(New QuadNode(New RectangleF(bounds.X + hw, bounds.Y + hh, hw, hh)))
             End If
             Dim toRemove As List(Of QuadNode) = New List(Of QuadNode)()
             'ic iceyi arpıyoruz
